@@ -1,0 +1,4 @@
+Partial Friend Class FormAdapter
+    Inherits System.Windows.Forms.UserControl
+
+End Class

@@ -6,7 +6,7 @@ Namespace MVVM.ViewModels
         ''' <summary>
         ''' Receives the form to bind, plus any arguments the caller passes.
         ''' </summary>
-        Sub Setup(view As FormAdapter, ParamArray args() As Object)
+        Sub Setup(view As B1.Forms.Adapters.FormAdapter, ParamArray args() As Object)
         Sub SetupAdd()
         Sub SetupUpdate()
         Sub SetupSearch()

@@ -4,7 +4,7 @@ Namespace MVVM.Views
 
 	<CLSCompliant(False)>
 	Partial Class TextViewerView
-        Inherits FormAdapter
+        Inherits B1.Forms.Adapters.FormAdapter
 
         Friend btnFechar As ButtonAdapter
         Friend txt1 As EditTextAdapter
@@ -21,7 +21,7 @@ Namespace MVVM.Views
             Me.txt1.Active = Nothing
             Me.txt1.AffectsFormMode = True
             Me.txt1.BackColor = -1
-            Me.txt1.BorderStyle = BorderStyle.None
+            Me.txt1.BorderStyle = System.Windows.Forms.BorderStyle.None
             Me.txt1.DataSourceTableName = Nothing
             Me.txt1.DataSourceUID = Nothing
             Me.txt1.Description = ""

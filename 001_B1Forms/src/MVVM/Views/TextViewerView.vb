@@ -2,7 +2,7 @@ Imports B1.Forms.Adapters
 
 Namespace MVVM.Views
 	Public Class TextViewerView
-		Inherits FormAdapter
+		Inherits B1.Forms.Adapters.FormAdapter
 		Implements ITextViewerView
 
 		Public Sub New()

@@ -3,7 +3,7 @@ Namespace MVVM.Views
 
     <CLSCompliant(False)>
     Partial Class ZoomView
-        Inherits FormAdapter
+        Inherits B1.Forms.Adapters.FormAdapter
 
         Friend btnCancel As B1.Forms.Adapters.ButtonAdapter
         Friend grid As B1.Forms.Adapters.GridAdapter

@@ -2,7 +2,7 @@ Imports B1.Forms.Adapters
 
 Namespace MVVM.Views
     Public Class ZoomView
-        Inherits FormAdapter
+        Inherits B1.Forms.Adapters.FormAdapter
         Implements IZoom
 
         ''' <summary>
@@ -33,6 +33,13 @@ Namespace MVVM.Views
             Finally
                 SBOForm.Freeze(False)
             End Try
+        End Sub
+
+        Private Sub SetupHandlers()
+            AddHandler btnSel.et_CLICK, AddressOf ButtonSelectItem
+            AddHandler btnCancel.et_CLICK, AddressOf FormClose
+            AddHandler grid.et_DOUBLE_CLICK, AddressOf SBOItemEvent
+            AddHandler et_FORM_UNLOAD, AddressOf Unload
         End Sub
 
         Private Sub SBOItemEvent(FormUID As String, ByRef pval As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)

@@ -75,6 +75,7 @@ Namespace MVVM.Views
             'TextViewer
             '
             Me.Cacheable = False
+            Me.WithEvents = True
             Me.Controls.Add(Me.btnFechar)
             Me.Controls.Add(Me.txt1)
             Me.LocationCenter = True

@@ -27,7 +27,7 @@ Namespace MVVM.Views
                 Console.Write(ex.Message)
                 SBOApplication.StatusBar.SetText(ex.Message, SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
             Finally
-                SBOForm.Freeze(False)
+                SBOForm?.Freeze(False)
             End Try
         End Sub
 

@@ -85,6 +85,7 @@ Namespace MVVM.Views
             'ZoomView
             '
             Me.Cacheable = False
+            Me.WithEvents = True
             Me.Controls.Add(Me.btnSel)
             Me.Controls.Add(Me.btnCancel)
             Me.Controls.Add(Me.grid)

@@ -31,7 +31,7 @@ Namespace MVVM.Views
                 Console.Write(ex.Message)
                 SBOApplication.StatusBar.SetText(ex.Message, SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
             Finally
-                SBOForm.Freeze(False)
+                SBOForm?.Freeze(False)
             End Try
         End Sub
 
@@ -43,8 +43,8 @@ Namespace MVVM.Views
         End Sub
 
         Private Sub SBOItemEvent(FormUID As String, ByRef pval As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
-            ' Reacts only to before-action double-clicks on this form's grid.
-            If FormUID = SBOForm.UniqueID AndAlso pval.BeforeAction AndAlso pval.EventType = SAPbouiCOM.BoEventTypes.et_DOUBLE_CLICK AndAlso pval.ItemUID = grid.Name Then
+            ' Reacts only to completed double-clicks on this form's grid.
+            If FormUID = SBOForm.UniqueID AndAlso pval.ActionSuccess AndAlso pval.EventType = SAPbouiCOM.BoEventTypes.et_DOUBLE_CLICK AndAlso pval.ItemUID = grid.Name Then
                 SelectItem(FormUID, pval, BubbleEvent)
             End If
 

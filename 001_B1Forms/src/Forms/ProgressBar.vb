@@ -23,6 +23,8 @@ Partial Public Class ProgressBar
         Me.CloseActiveFormModal()
         MyBase.Show()
         Me._SBOApplication = SBOApplication
+        ' Forms with WithEvents filter the unload to their own types, so this one adds its type.
+        Adapters.ApplicationAdapter.SetEventFilterEx(BoEventTypes.et_FORM_UNLOAD, FormTypeEx)
         Me.Initialize()
     End Sub
 
@@ -92,6 +94,7 @@ Partial Public Class ProgressBar
             ' Raised before the unload, and only for this window's own form.
             If FormUID = SBOForm.UniqueID AndAlso pVal.EventType = SAPbouiCOM.BoEventTypes.et_FORM_UNLOAD Then
                 RaiseEvent OnCloseEvent()
+                Adapters.ApplicationAdapter.RemoveEventFilterEx(BoEventTypes.et_FORM_UNLOAD, FormTypeEx)
             End If
         End If
     End Sub

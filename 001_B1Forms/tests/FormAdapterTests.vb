@@ -153,8 +153,11 @@ Public Class FormAdapterTests
     Public Sub ClosingTheLastFormEndsTheMessageLoopWhenAsked()
         Dim view As New CustomerForm With {.Cacheable = False}
         Dim timedOut = False
+        Dim countBefore = ApplicationAdapter.FormCount
         ApplicationAdapter.ExitApplicationAllFormsClosed = True
         Try
+            ' Only this form counts: forms that other tests left counted stay out of it.
+            ApplicationAdapter.FormCount = 0
             view.Show()
             Using closer As New Timer With {.Interval = 50}, guard As New Timer With {.Interval = 5000}
                 AddHandler closer.Tick, Sub()
@@ -169,10 +172,11 @@ Public Class FormAdapterTests
                 guard.Start()
                 System.Windows.Forms.Application.Run()
             End Using
+            Assert.Equal(0, ApplicationAdapter.FormCount)
         Finally
             ApplicationAdapter.ExitApplicationAllFormsClosed = False
+            ApplicationAdapter.FormCount = countBefore
         End Try
         Assert.False(timedOut)
-        Assert.Equal(0, ApplicationAdapter.FormCount)
     End Sub
 End Class

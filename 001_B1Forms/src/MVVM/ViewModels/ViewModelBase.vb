@@ -469,8 +469,9 @@ Namespace MVVM.ViewModels
         Private Sub SetValueToModelByControl(ControlName As String)
             Try
                 ' Each bound single control must have a UserDataSource named "DS" plus the control
-                ' name; for control "txtCode" that is "DStxtCode".
-                Dim ds As SAPbouiCOM.UserDataSource = _View.DataSources.UserDataSources.Item(String.Format("DS{0}", ControlName))
+                ' name, cut to 10 characters as the adapters create it; for control "txtCustomer"
+                ' that is "DStxtCusto".
+                Dim ds As SAPbouiCOM.UserDataSource = _View.DataSources.UserDataSources.Item(Mid(String.Format("DS{0}", ControlName), 1, 10))
                 If Not ds Is Nothing Then
                     Dim value As String = ds.Value.Trim
                     ' A blank or whitespace-only entry reaches the model as Nothing, not as an

@@ -495,11 +495,12 @@ Namespace MVVM.ViewModels
                 Dim v As Object = Value
                 ' For Boolean properties, only "Y" is True. Nothing and "N" both give False.
                 If propertyType Is GetType(Boolean) Then v = Value = "Y"
+                If Not v Is Nothing Then v = Convert.ChangeType(v, propertyType)
                 ' While the model setter runs, PropertyChanged comes back into
                 ' SetValueToSingleControls. This name is what keeps that call from rewriting the
                 ' source control.
                 _ModifierControlName = ControlName
-                objProperty.SetValue(_Model, If(v Is Nothing, Nothing, Convert.ChangeType(v, propertyType)))
+                objProperty.SetValue(_Model, v)
                 _ModifierControlName = Nothing
             End If
         End Sub
@@ -524,11 +525,6 @@ Namespace MVVM.ViewModels
         Private Sub SetValueToList(ListName As String, ListPropertyName As String, ListIndex As Integer, Value As Object)
             Dim theList As IList = TryCast(GetProperty(_Model, ListName).GetValue(_Model), IList)
             If Not theList Is Nothing AndAlso theList.Count > 0 Then
-                ' These two names mark the list and property being edited from the grid.
-                ' OnPropertyChangedInCollection then skips writing that cell back into the
-                ' DataTable.
-                _ModifierListName = ListName
-                _ModifierListPropertyName = ListPropertyName
                 ' The grid row number is used directly as the list index, so grid row order must
                 ' match list order.
                 Dim objListValue = theList.Item(ListIndex)
@@ -543,6 +539,11 @@ Namespace MVVM.ViewModels
                     v = If(Value Is Nothing, Nothing, Convert.ChangeType(Value, propertyType))
                 End If
 
+                ' These two names mark the list and property being edited from the grid.
+                ' OnPropertyChangedInCollection then skips writing that cell back into the
+                ' DataTable.
+                _ModifierListName = ListName
+                _ModifierListPropertyName = ListPropertyName
                 objProperty.SetValue(objListValue, v)
                 _ModifierListName = Nothing
                 _ModifierListPropertyName = Nothing

@@ -251,8 +251,7 @@ Namespace MVVM.Adapters
                     Return Decimal.Parse(RawValue).ToString(FormatPattern)
                 End If
             ElseIf tt Is GetType(DateTime) OrElse tt Is GetType(Date) Then
-                ' The value is turned into text and parsed back with the current culture.
-                Dim d As DateTime = DateTime.Parse(RawValue)
+                Dim d As DateTime = RawValue
                 Console.WriteLine(d)
                 ' Dates on or before 1900-01-01, including an unset DateTime, give an empty cell.
                 If d > _REFDATE Then

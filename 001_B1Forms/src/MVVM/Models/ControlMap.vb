@@ -12,6 +12,13 @@ Namespace MVVM.Models
             ColumnVisible = True
         End Sub
         ''' <summary>
+        ''' An attribute argument can't be Nullable, so FieldType is given here.
+        ''' </summary>
+        Public Sub New(FieldType As SAPbouiCOM.BoFieldsType)
+            Me.New()
+            Me.FieldType = FieldType
+        End Sub
+        ''' <summary>
         ''' When unset, the column type is inferred from the property type and Size is not used.
         ''' </summary>
         Public Property FieldType As Nullable(Of SAPbouiCOM.BoFieldsType)

@@ -37,6 +37,7 @@ Public Class FolderAdapter
         _SBOApplication = GetApplication()
         _Form = SBOForm
         CreateFolderByTabs()
+        RegisterToRecycle(Me, _Form.UniqueID)
     End Sub
 
     ''' <summary>
@@ -51,6 +52,7 @@ Public Class FolderAdapter
         _SBOApplication = GetApplication()
         _Form = SBOForm
         CreateFolderByTabs()
+        RegisterToRecycle(Me, _Form.UniqueID)
     End Sub
 
     Private Sub CreateFolderByTabs()

@@ -1,0 +1,114 @@
+''' <summary>
+''' One control of each kind with events on, plus a disabled edit text and combo box. Every
+''' adapter event raised in a before pass is logged as "control:event".
+''' </summary>
+Public Class ItemsForm
+    Inherits FormAdapter
+    Friend cmb, cmbOff As ComboBoxAdapter
+    Public ReadOnly Log As New List(Of String)
+    Public Sub New()
+        MyBase.New()
+        cmb = New ComboBoxAdapter With {.Name = "cmb", .WithEvents = True}
+        cmbOff = New ComboBoxAdapter With {.Name = "cmbOff", .WithEvents = True, .Enabled = False}
+        Controls.AddRange({New EditTextAdapter With {.Name = "txt", .WithEvents = True},
+                           New EditTextAdapter With {.Name = "txtOff", .WithEvents = True, .Enabled = False},
+                           cmb, cmbOff,
+                           New ButtonAdapter With {.Name = "btn", .WithEvents = True},
+                           New CheckBoxAdapter With {.Name = "chk", .WithEvents = True},
+                           New StaticTextAdapter With {.Name = "lbl", .WithEvents = True},
+                           New GridAdapter With {.Name = "grd", .WithEvents = True}})
+        For Each c As Control In Controls
+            Dim control = c.Name
+            For Each ev In c.GetType().GetEvents().Where(Function(e) e.EventHandlerType Is GetType(ApplicationAdapter.SBOItemEvent))
+                ev.AddEventHandler(c, New ApplicationAdapter.SBOItemEvent(
+                    Sub(uid As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef bubble As Boolean)
+                        If pVal.BeforeAction Then Log.Add(control & ":" & ev.Name)
+                    End Sub))
+            Next
+        Next
+        Name = "ItemsForm"
+        Title = "Items"
+        Size = New Size(400, 300)
+        [WithEvents] = True
+    End Sub
+End Class
+
+''' <summary>An edit text and a combo box that show the search icon on focus, and a plain field.</summary>
+Public Class SearchForm
+    Inherits FormAdapter
+    Public ReadOnly Log As New List(Of String)
+    Public Sub New()
+        MyBase.New()
+        Dim txtS As New EditTextAdapter With {.Name = "txtS", .WithEvents = True, .ShowSearchIconOnGotFocus = True, .Location = New Point(10, 10)}
+        Dim cmbS As New ComboBoxAdapter With {.Name = "cmbS", .WithEvents = True, .ShowSearchIconOnGotFocus = True, .Location = New Point(10, 40)}
+        Controls.AddRange({txtS, cmbS, New EditTextAdapter With {.Name = "txtNext", .Location = New Point(10, 70)}})
+        AddHandler txtS.et_SEARCH_CLICK, AddressOf SearchClick
+        AddHandler cmbS.et_SEARCH_CLICK, AddressOf SearchClick
+        Name = "SearchForm"
+        Title = "Search"
+        Size = New Size(300, 200)
+        [WithEvents] = True
+    End Sub
+    Private Sub SearchClick(uid As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef bubble As Boolean)
+        If pVal.BeforeAction Then Log.Add(pVal.ItemUID)
+    End Sub
+End Class
+
+Public Class ItemEventsTests
+    Private Shared Sub ActOnEveryControl(f As ItemsForm)
+        f.cmb.ValidValues.Add("1", "One")
+        SAPbouiCOM.Person.Click(f.UniqueID, "txt")
+        SAPbouiCOM.Person.Choose(f.UniqueID, "cmb", "One")
+        SAPbouiCOM.Person.Click(f.UniqueID, "btn")
+        SAPbouiCOM.Person.Click(f.UniqueID, "chk")
+        SAPbouiCOM.Person.Click(f.UniqueID, "lbl")
+        SAPbouiCOM.Person.DoubleClickRow(f.UniqueID, "grd", 0)
+    End Sub
+
+    <Fact>
+    Public Sub ItemEventsReachOnlyTheirOwnFormAndItem()
+        Dim f1 As New ItemsForm, f2 As New ItemsForm
+        f1.Show()
+        f2.Show()
+        ActOnEveryControl(f1)
+        ActOnEveryControl(f2)
+        f1.SBOForm.Close()
+        f2.SBOForm.Close()
+        Dim expected = {"txt:et_CLICK", "cmb:et_GOT_FOCUS", "cmb:et_COMBO_SELECT", "btn:et_CLICK", "btn:et_ITEM_PRESSED",
+                        "chk:et_ITEM_PRESSED", "lbl:et_CLICK", "grd:et_CLICK", "grd:et_DOUBLE_CLICK"}
+        Assert.Equal(expected, f1.Log)
+        Assert.Equal(expected, f2.Log)
+    End Sub
+
+    <Fact>
+    Public Sub DisabledEditTextAndComboBoxRaiseNone()
+        Dim f As New ItemsForm
+        f.Show()
+        f.cmbOff.ValidValues.Add("1", "One")
+        SAPbouiCOM.Person.Type(f.UniqueID, "txtOff", "x")
+        SAPbouiCOM.Person.Choose(f.UniqueID, "cmbOff", "One")
+        SAPbouiCOM.Person.Click(f.UniqueID, "cmbOff")
+        f.SBOForm.Close()
+        Assert.Empty(f.Log)
+    End Sub
+
+    <Theory>
+    <InlineData("txtS", 12)>
+    <InlineData("cmbS", 42)>
+    Public Sub SearchIconShowsOnFocusHidesOnLeaveAndRaisesClick(field As String, top As Integer)
+        Dim f As New SearchForm
+        f.Show()
+        SAPbouiCOM.Person.Focus(f.UniqueID, field)
+        Dim icon = f.SBOForm.Items.Item(field & "SI")
+        Dim shown = {icon.Visible, icon.Left, icon.Top, icon.Width, icon.Height}
+        Dim picture = DirectCast(icon.Specific, SAPbouiCOM.PictureBox).Picture
+        SAPbouiCOM.Person.Focus(f.UniqueID, "txtNext")
+        Dim visibleAfterLeave = icon.Visible
+        SAPbouiCOM.Person.Click(f.UniqueID, field & "SI")
+        f.SBOForm.Close()
+        Assert.Equal({True, 92, top, 10, 10}, shown)
+        Assert.EndsWith("\Search.png", picture)
+        Assert.False(visibleAfterLeave)
+        Assert.Equal({field & "SI"}, f.Log)
+    End Sub
+End Class

@@ -449,7 +449,7 @@ namespace LANVENO
 
 				if (!(path == "")) {
 					if (My.MyProject.Computer.FileSystem.DirectoryExists(path)) {
-						My.MyProject.Computer.FileSystem.DeleteDirectory(path, FileIO.DeleteDirectoryOption.DeleteAllContents);
+						My.MyProject.Computer.FileSystem.DeleteDirectory(path, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents);
 						MsgBox("Addon " + _AddonName + " foi removido com sucesso.", MsgBoxStyle.Information, "Sucesso");
 						string ErrInfo = "";
 						EndUninstall(ref ErrInfo, true);

@@ -37,12 +37,6 @@ End Class
 
 Public Class FormAdapterTests
 
-    Private Shared ReadOnly Property Client As Application
-        Get
-            Return ApplicationAdapter.GetApplication()
-        End Get
-    End Property
-
     <Fact>
     Public Sub ShowBuildsTheDesignedFormOnTheClient()
         Dim view As New CustomerForm With {.Cacheable = False}

@@ -16,12 +16,6 @@ Public Class ProgressOwnerForm
 End Class
 
 Public Class ProgressBarTest
-    Private Shared ReadOnly Property Client As Application
-        Get
-            Return ApplicationAdapter.GetApplication()
-        End Get
-    End Property
-
     <Fact>
     Public Sub ShowsReusesAndClosesTheProgressWindow()
         Dim owner As New ProgressOwnerForm

@@ -13,12 +13,6 @@ End Class
 
 Public Class ViewsTests
 
-    Private Shared ReadOnly Property Client As Application
-        Get
-            Return ApplicationAdapter.GetApplication()
-        End Get
-    End Property
-
     <Fact>
     Public Sub TextViewerShowsTheTextAndClosesOnFechar()
         Dim view As New TextViewerView

@@ -61,7 +61,7 @@ namespace SAPbouiCOM
         internal ClientApplication()
         {
             OpenForms = new FormList(this);
-            RootMenus = new MenuList(this, null);
+            RootMenus = new MenuList(this);
             foreach (var uid in new[] { "1280", "1281", "1282" })
                 RootMenus.Add(uid, uid);
         }
@@ -125,9 +125,9 @@ namespace SAPbouiCOM
             return bubble;
         }
 
-        internal void ClickItem(ClientItem item, bool inner, string colUID = "", int row = -1)
+        internal void ClickItem(ClientItem item, bool inner)
         {
-            if (!Perform(item.Form, BoEventTypes.et_CLICK, item.UniqueID, inner, null, colUID, row)) return;
+            if (!Perform(item.Form, BoEventTypes.et_CLICK, item.UniqueID, inner, null)) return;
             if (item.Specific is IPressable pressable)
                 Perform(item.Form, BoEventTypes.et_ITEM_PRESSED, item.UniqueID, inner, pressable.Press);
         }
@@ -139,12 +139,11 @@ namespace SAPbouiCOM
             Perform(form, BoEventTypes.et_FORM_UNLOAD, "", inner, () => OpenForms.List.Remove(form));
         }
 
-        internal bool ChooseMenu(string menuUID)
+        internal void ChooseMenu(string menuUID)
         {
             if (!AllMenus.ContainsKey(menuUID)) throw new COMException("Menu - no entry " + menuUID + " to choose.");
             var active = OpenForms.List.LastOrDefault();
-            if (!Passes(BoEventTypes.et_MENU_CLICK, active?.TypeEx)) return true;
-            return FireMenu(menuUID, true) && FireMenu(menuUID, false);
+            if (Passes(BoEventTypes.et_MENU_CLICK, active?.TypeEx) && FireMenu(menuUID, true)) FireMenu(menuUID, false);
         }
 
         private bool FireMenu(string menuUID, bool before)
@@ -248,7 +247,7 @@ namespace SAPbouiCOM
         internal MenuEntry(ClientApplication app, string uid, string caption, MenuList parent)
         {
             UID = uid; Caption = caption; Parent = parent;
-            SubMenus = new MenuList(app, this);
+            SubMenus = new MenuList(app);
         }
     }
 
@@ -258,7 +257,7 @@ namespace SAPbouiCOM
         private readonly ClientApplication _app;
         internal readonly List<MenuEntry> Entries = new List<MenuEntry>();
 
-        internal MenuList(ClientApplication app, MenuEntry owner) { _app = app; }
+        internal MenuList(ClientApplication app) { _app = app; }
 
         internal MenuEntry Add(string uid, string caption)
         {

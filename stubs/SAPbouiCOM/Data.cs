@@ -116,7 +116,7 @@ namespace SAPbouiCOM
             switch (type)
             {
                 case BoFieldsType.ft_Sum:
-                    return string.IsNullOrEmpty(s) && !(value is ValueType) ? 0.0 : System.Convert.ToDouble(value, CultureInfo.InvariantCulture);
+                    return value == null || s == "" ? 0.0 : System.Convert.ToDouble(value, CultureInfo.InvariantCulture);
                 case BoFieldsType.ft_Date:
                     if (value is DateTime d) return d;
                     return string.IsNullOrEmpty(s) ? EmptyDate : DateTime.ParseExact(s, "yyyyMMdd", CultureInfo.InvariantCulture);

@@ -99,6 +99,20 @@ Public Class FormAdapterTests
     End Sub
 
     <Fact>
+    Public Sub TheRefusalLeavesTheOpenFormAndItsAdapterAsTheyWere()
+        Dim view As New CustomerForm With {.Cacheable = False}
+        view.Show()
+        Dim count = ApplicationAdapter.FormCount
+        Assert.Throws(Of Exception)(Sub() view.Show())
+        Assert.Equal(count, ApplicationAdapter.FormCount)
+        Assert.NotNull(view.SBOForm)
+        ' The adapter still hears its form: closing it disposes the adapter once.
+        Person.Close(view.UniqueID)
+        Assert.Null(view.SBOForm)
+        Assert.Equal(count - 1, ApplicationAdapter.FormCount)
+    End Sub
+
+    <Fact>
     Public Sub ACachedFormIsRebuiltFromItsLayout()
         Dim first As New CustomerForm
         first.Show()

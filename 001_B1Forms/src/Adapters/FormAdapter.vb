@@ -56,16 +56,17 @@ Namespace Adapters
         ''' <summary>
         ''' Creates the screen either from scratch or from cached XML, then adds the event filters,
         ''' counts the screen and registers it for recycling. If a screen with this UniqueID is
-        ''' already open, that screen is selected and an exception is thrown. Any failure disposes
-        ''' this adapter and rethrows.
+        ''' already open, that screen is selected and an exception is thrown, leaving the open screen
+        ''' and its adapter as they were. Any other failure disposes this adapter and rethrows.
         ''' </summary>
         Public Sub Show()
+            Dim form As SAPbouiCOM.Form = Nothing
             Try
                 'Get Application
                 _SBOApplication = ApplicationAdapter.GetApplication()
 
                 'Get form if already opened
-                Dim form = FormExists()
+                form = FormExists()
 
                 'Check if alredy opened
                 If form IsNot Nothing Then
@@ -182,7 +183,7 @@ Namespace Adapters
                     ApplicationAdapter.RegisterToRecycle(Me, UniqueID)
 
                 End If
-            Catch ex As Exception
+            Catch ex As Exception When form Is Nothing
                 'Error, ensure will be released
                 Dispose()
                 'Throw

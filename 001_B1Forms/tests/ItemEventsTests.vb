@@ -111,4 +111,18 @@ Public Class ItemEventsTests
         Assert.False(visibleAfterLeave)
         Assert.Equal({field & "SI"}, f.Log)
     End Sub
+
+    <Fact>
+    Public Sub AComboBoxSearchIconAnswersOnlyItsOwnForm()
+        Dim f1 As New SearchForm, f2 As New SearchForm
+        f1.Show()
+        f2.Show()
+        SAPbouiCOM.Person.Focus(f2.UniqueID, "cmbS")
+        SAPbouiCOM.Person.Focus(f1.UniqueID, "cmbS")
+        SAPbouiCOM.Person.Click(f1.UniqueID, "cmbSSI")
+        f1.SBOForm.Close()
+        f2.SBOForm.Close()
+        Assert.Equal({"cmbSSI"}, f1.Log)
+        Assert.Empty(f2.Log)
+    End Sub
 End Class

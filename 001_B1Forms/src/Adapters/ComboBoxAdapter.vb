@@ -786,10 +786,10 @@ Namespace Adapters
                 End Select
             End If
 
-            ' This check runs outside the form and item filter above. _SearchUID stays Nothing
-            ' until GetSearchItem has run for the first time, which happens on the first
-            ' successful focus change with ShowSearchIconOnGotFocus on.
-            If pVal.ItemUID = _SearchUID Then
+            ' Only this form's icon counts. _SearchUID stays Nothing until GetSearchItem has run
+            ' for the first time, which happens on the first successful focus change with
+            ' ShowSearchIconOnGotFocus on.
+            If FormUID = Me.SBOForm.UniqueID AndAlso pVal.ItemUID = _SearchUID Then
                 If pVal.EventType = SAPbouiCOM.BoEventTypes.et_CLICK Then RaiseEvent et_SEARCH_CLICK(FormUID, pVal, BubbleEvent)
             End If
         End Sub

@@ -1,6 +1,7 @@
 ''' <summary>
-''' One control of each kind with events on, plus a disabled edit text and combo box. Every
-''' adapter event raised in a before pass is logged as "control:event".
+''' One control of each kind with events on (the folder with one tab, "tabF", pressed as it
+''' loads), plus a disabled edit text and combo box. Every adapter event raised in a before pass
+''' is logged as "control:event".
 ''' </summary>
 Public Class ItemsForm
     Inherits FormAdapter
@@ -10,13 +11,15 @@ Public Class ItemsForm
         MyBase.New()
         cmb = New ComboBoxAdapter With {.Name = "cmb", .WithEvents = True}
         cmbOff = New ComboBoxAdapter With {.Name = "cmbOff", .WithEvents = True, .Enabled = False}
+        Dim fld As New FolderAdapter With {.Name = "fld"}
+        fld.TabPages.Add("tabF", "F")
         Controls.AddRange({New EditTextAdapter With {.Name = "txt", .WithEvents = True},
                            New EditTextAdapter With {.Name = "txtOff", .WithEvents = True, .Enabled = False},
                            cmb, cmbOff,
                            New ButtonAdapter With {.Name = "btn", .WithEvents = True},
                            New CheckBoxAdapter With {.Name = "chk", .WithEvents = True},
                            New StaticTextAdapter With {.Name = "lbl", .WithEvents = True},
-                           New GridAdapter With {.Name = "grd", .WithEvents = True}})
+                           New GridAdapter With {.Name = "grd", .WithEvents = True}, fld})
         For Each c As Control In Controls
             Dim control = c.Name
             For Each ev In c.GetType().GetEvents().Where(Function(e) e.EventHandlerType Is GetType(ApplicationAdapter.SBOItemEvent))
@@ -55,14 +58,15 @@ Public Class SearchForm
 End Class
 
 Public Class ItemEventsTests
-    Private Shared Sub ActOnEveryControl(f As ItemsForm)
-        f.cmb.ValidValues.Add("1", "One")
-        SAPbouiCOM.Person.Click(f.UniqueID, "txt")
-        SAPbouiCOM.Person.Choose(f.UniqueID, "cmb", "One")
-        SAPbouiCOM.Person.Click(f.UniqueID, "btn")
-        SAPbouiCOM.Person.Click(f.UniqueID, "chk")
-        SAPbouiCOM.Person.Click(f.UniqueID, "lbl")
-        SAPbouiCOM.Person.DoubleClickRow(f.UniqueID, "grd", 0)
+    Private Shared Sub ActOnEveryControl(uid As String)
+        CType(Client.Forms.Item(uid).Items.Item("cmb").Specific, SAPbouiCOM.IComboBox).ValidValues.Add("1", "One")
+        SAPbouiCOM.Person.Click(uid, "txt")
+        SAPbouiCOM.Person.Choose(uid, "cmb", "One")
+        SAPbouiCOM.Person.Click(uid, "btn")
+        SAPbouiCOM.Person.Click(uid, "chk")
+        SAPbouiCOM.Person.Click(uid, "lbl")
+        SAPbouiCOM.Person.DoubleClickRow(uid, "grd", 0)
+        SAPbouiCOM.Person.Click(uid, "tabF")
     End Sub
 
     <Fact>
@@ -70,20 +74,34 @@ Public Class ItemEventsTests
         Dim f1 As New ItemsForm, f2 As New ItemsForm
         f1.Show()
         f2.Show()
-        ActOnEveryControl(f1)
-        ActOnEveryControl(f2)
+        ActOnEveryControl(f1.UniqueID)
+        ActOnEveryControl(f2.UniqueID)
         f1.SBOForm.Close()
         f2.SBOForm.Close()
-        Dim expected = {"txt:et_CLICK", "cmb:et_GOT_FOCUS", "cmb:et_COMBO_SELECT", "btn:et_CLICK", "btn:et_ITEM_PRESSED",
-                        "chk:et_ITEM_PRESSED", "lbl:et_CLICK", "grd:et_CLICK", "grd:et_DOUBLE_CLICK"}
+        Dim expected = {"fld:et_ITEM_PRESSED", "txt:et_CLICK", "cmb:et_GOT_FOCUS", "cmb:et_COMBO_SELECT", "btn:et_CLICK", "btn:et_ITEM_PRESSED",
+                        "chk:et_ITEM_PRESSED", "lbl:et_CLICK", "grd:et_CLICK", "grd:et_DOUBLE_CLICK", "fld:et_ITEM_PRESSED"}
         Assert.Equal(expected, f1.Log)
         Assert.Equal(expected, f2.Log)
+    End Sub
+
+    <Fact>
+    Public Sub DisposingTheFormAsAnyDisposableReleasesItAndEveryControl()
+        Dim f As New ItemsForm
+        f.Show()
+        Dim uid = f.UniqueID, count = ApplicationAdapter.FormCount
+        f.Log.Clear()
+        DirectCast(f, IDisposable).Dispose()
+        ActOnEveryControl(uid)
+        SAPbouiCOM.Person.Close(uid)
+        Assert.Empty(f.Log)
+        Assert.Equal(count - 1, ApplicationAdapter.FormCount)
     End Sub
 
     <Fact>
     Public Sub DisabledEditTextAndComboBoxRaiseNone()
         Dim f As New ItemsForm
         f.Show()
+        f.Log.Clear()
         f.cmbOff.ValidValues.Add("1", "One")
         SAPbouiCOM.Person.Type(f.UniqueID, "txtOff", "x")
         SAPbouiCOM.Person.Choose(f.UniqueID, "cmbOff", "One")

@@ -791,12 +791,10 @@ Namespace Adapters
         Private _Disposed As Boolean = False
 
         ''' <summary>
-        ''' Shadows, not Overrides. Only calls made through a ButtonAdapter reference run this
-        ''' method. Disposal through a Control or Component reference, or by a container, goes
-        ''' straight to the base Dispose and does not clear these fields or set _Disposed. Repeat
-        ''' calls return early.
+        ''' Overrides the base Dispose, so disposal through a Control or Component reference, or by
+        ''' a container, also clears these fields and sets _Disposed. Repeat calls return early.
         ''' </summary>
-        Public Shadows Sub Dispose(ByVal disposing As Boolean)
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             If _Disposed Then Return
             If (disposing) Then
                 ' Clearing the WithEvents field detaches the ItemEvent handler, so no further host
@@ -815,7 +813,7 @@ Namespace Adapters
             MyBase.Dispose(disposing)
         End Sub
 
-        Public Shadows Sub Dispose()
+        Public Overloads Sub Dispose()
             Dispose(True)
             ' Finalization is suppressed only on this parameterless path.
             GC.SuppressFinalize(Me)

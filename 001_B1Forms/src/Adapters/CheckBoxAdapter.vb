@@ -936,7 +936,7 @@ Namespace Adapters
         ''' _SBOApplicationWithEvents detaches the event handler. After disposal, the item, form and
         ''' designer references are Nothing.
         ''' </summary>
-        Public Overloads Sub Dispose(ByVal disposing As Boolean)
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             If _Disposed Then
                 Exit Sub
             End If

@@ -1133,7 +1133,7 @@ Namespace Adapters
 
         Dim _Disposed As Boolean = False
 
-        Public Overloads Sub Dispose(ByVal disposing As Boolean)
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             ' A second call does nothing.
             If _Disposed Then Return
 

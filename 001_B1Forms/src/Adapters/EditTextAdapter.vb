@@ -1425,7 +1425,7 @@ Public Class EditTextAdapter
     ''' <summary>
     ''' _Disposed makes a second call a no-op and also stops the event handler.
     ''' </summary>
-    Public Overloads Sub Dispose(ByVal disposing As Boolean)
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If _Disposed Then
             Return
         End If

@@ -651,7 +651,7 @@ Public Class FolderAdapter
 #Region "IDisposable"
     Private _Disposed As Boolean = False
 
-    Public Overloads Sub Dispose(disposing As Boolean)
+    Protected Overrides Sub Dispose(disposing As Boolean)
         If _Disposed Then
             Return
         End If

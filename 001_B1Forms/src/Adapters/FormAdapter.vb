@@ -1254,7 +1254,7 @@ Namespace Adapters
         ''' Runs once; later calls return at once. FormCount is decremented only when disposing is
         ''' True.
         ''' </summary>
-        Public Overloads Sub Dispose(ByVal disposing As Boolean)
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             ' Check to see if Dispose has already been called.
             If _Disposed Then Exit Sub
 

@@ -843,7 +843,7 @@ Namespace Adapters
         End Sub
 
 
-        Public Overloads Sub Dispose(disposing As Boolean)
+        Protected Overrides Sub Dispose(disposing As Boolean)
 
             If (Not Me._Disposed) Then
 

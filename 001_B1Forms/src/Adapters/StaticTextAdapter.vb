@@ -839,7 +839,7 @@ Namespace Adapters
         ''' Repeated calls are no-ops because of _Disposed. The SBO item stays on the form; only
         ''' this control's references are released.
         ''' </summary>
-        Public Overloads Sub Dispose(disposing As Boolean)
+        Protected Overrides Sub Dispose(disposing As Boolean)
             If (Me._Disposed) Then Return
             If (disposing) Then
                 ' Coloque seu codigo de dispose aqui

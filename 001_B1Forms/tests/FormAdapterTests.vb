@@ -40,6 +40,11 @@ Public Class FormAdapterTests
     <Fact>
     Public Sub ShowBuildsTheDesignedFormOnTheClient()
         Dim view As New CustomerForm With {.Cacheable = False}
+        Dim paned As Object() = {view.txtNotes, view.cbGroup, view.btnSave, view.lblCode, view.grdLines}
+        For Each c In paned
+            c.FromPane = 1
+            c.ToPane = 2
+        Next
         view.Show()
         Try
             Dim form = Client.Forms.Item(view.UniqueID)
@@ -65,6 +70,9 @@ Public Class FormAdapterTests
             Assert.Equal("Salvar", CType(form.Items.Item("btnSave").Specific, IButton).Caption)
             Assert.Equal("Código", CType(form.Items.Item("lblCode").Specific, IStaticText).Caption)
             Assert.Equal("Ativo", CType(form.Items.Item("chkActive").Specific, ICheckBox).Caption)
+            For Each c In paned
+                Assert.Equal({1, 2}, {form.Items.Item(c.Name).FromPane, form.Items.Item(c.Name).ToPane})
+            Next
 
             ' Edits and combos hold their values in user data sources "DS" + name cut to 10.
             view.cbGroup.SBOComboBox.ValidValues.Add("A", "Atacado")

@@ -156,6 +156,7 @@ Namespace Adapters
             ConcreteObj.RightJustified = DesignerObj.RightJustified
             ConcreteObj.TextStyle = DesignerObj.TextStyle
             ConcreteObj.Top = DesignerObj.Top
+            ConcreteObj.FromPane = DesignerObj.FromPane
             ConcreteObj.ToPane = DesignerObj.ToPane
             ConcreteObj.Visible = DesignerObj.Visible
             ConcreteObj.Width = DesignerObj.Width

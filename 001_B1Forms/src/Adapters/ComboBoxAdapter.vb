@@ -180,19 +180,21 @@ Namespace Adapters
         ''' Item que será carregado.
         ''' 
         Public Sub LoadProperties(ByVal DesignerObj As SAPbouiCOM.IItem, ByVal ConcreteObj As SAPbouiCOM.IItem)
-            ' Only the properties listed here are copied. FromPane and ForeColor are not copied,
-            ' and LinkTo is copied only when it is not empty.
+            ' Only the properties listed here are copied, and LinkTo is copied only when it is not
+            ' empty.
             ConcreteObj.AffectsFormMode = DesignerObj.AffectsFormMode
             ConcreteObj.BackColor = DesignerObj.BackColor
             ConcreteObj.Description = DesignerObj.Description
             ConcreteObj.DisplayDesc = DesignerObj.DisplayDesc
             ConcreteObj.Enabled = DesignerObj.Enabled
             ConcreteObj.FontSize = DesignerObj.FontSize
+            ConcreteObj.ForeColor = DesignerObj.ForeColor
             ConcreteObj.Height = DesignerObj.Height
             ConcreteObj.Left = DesignerObj.Left
             ConcreteObj.RightJustified = DesignerObj.RightJustified
             ConcreteObj.TextStyle = DesignerObj.TextStyle
             ConcreteObj.Top = DesignerObj.Top
+            ConcreteObj.FromPane = DesignerObj.FromPane
             ConcreteObj.ToPane = DesignerObj.ToPane
             ConcreteObj.Visible = DesignerObj.Visible
             ConcreteObj.Width = DesignerObj.Width

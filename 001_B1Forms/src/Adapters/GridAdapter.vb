@@ -172,6 +172,7 @@ Namespace Adapters
             ConcreteObj.RightJustified = DesignerObj.RightJustified
             ConcreteObj.TextStyle = DesignerObj.TextStyle
             ConcreteObj.Top = DesignerObj.Top
+            ConcreteObj.FromPane = DesignerObj.FromPane
             ConcreteObj.ToPane = DesignerObj.ToPane
             ConcreteObj.Visible = DesignerObj.Visible
             ConcreteObj.Width = DesignerObj.Width
@@ -189,6 +190,7 @@ Namespace Adapters
 
             'Copy Properties
             ConcreteObj.SelectionMode = DesignerObj.SelectionMode
+            ConcreteObj.CollapseLevel = DesignerObj.CollapseLevel
 
             'Load DataTable
             If Not DesignerObj.DataTable Is Nothing Then

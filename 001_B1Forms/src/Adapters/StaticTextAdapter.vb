@@ -116,8 +116,7 @@ Namespace Adapters
                 Me._Item = Me._Form.Items.Add(Me.Name, BoFormItemTypes.it_STATIC)
                 Me._StaticText = Me._Item.Specific
                 LoadProperties(Me._DesignerItem, Me._Item)
-                ' Set after LoadProperties, so CurrentPane overrides the designer ToPane. FromPane
-                ' is set only on this path, because LoadProperties does not copy it.
+                ' Set after LoadProperties, so CurrentPane overrides the designer panes.
                 Me._Item.FromPane = CurrentPane
                 Me._Item.ToPane = CurrentPane
                 LoadStaticText(Me._DesignerStaticText, Me._StaticText)
@@ -155,6 +154,7 @@ Namespace Adapters
             ConcreteObj.RightJustified = DesignerObj.RightJustified
             ConcreteObj.TextStyle = DesignerObj.TextStyle
             ConcreteObj.Top = DesignerObj.Top
+            ConcreteObj.FromPane = DesignerObj.FromPane
             ConcreteObj.ToPane = DesignerObj.ToPane
             ConcreteObj.Visible = DesignerObj.Visible
             ConcreteObj.Width = DesignerObj.Width

@@ -107,11 +107,17 @@ Public Class FormAdapterTests
     End Sub
 
     <Fact>
-    Public Sub TheRefusalLeavesTheOpenFormAndItsAdapterAsTheyWere()
+    Public Sub ARefusedOrFailedShowLeavesTheCountAndTheOpenFormAsTheyWere()
         Dim view As New CustomerForm With {.Cacheable = False}
         view.Show()
         Dim count = ApplicationAdapter.FormCount
         Assert.Throws(Of Exception)(Sub() view.Show())
+        Assert.Equal(count, ApplicationAdapter.FormCount)
+        ' A form that fails while it is built was never counted either.
+        Dim broken As New CustomerForm With {.Cacheable = False}
+        broken.txtCustomerCode.DataSourceUID = "UDNone"
+        Assert.ThrowsAny(Of Exception)(Sub() broken.Show())
+        Person.Close(Client.Forms.ActiveForm.UniqueID)
         Assert.Equal(count, ApplicationAdapter.FormCount)
         Assert.NotNull(view.SBOForm)
         ' The adapter still hears its form: closing it disposes the adapter once.

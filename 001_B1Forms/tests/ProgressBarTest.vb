@@ -20,6 +20,7 @@ Public Class ProgressBarTest
     Public Sub ShowsReusesAndClosesTheProgressWindow()
         Dim owner As New ProgressOwnerForm
         owner.Show()
+        Dim count = ApplicationAdapter.FormCount
         owner.SetProgressBarMsg("Passo 30", 30, 60)
         Dim progress = Client.Forms.ActiveForm
         Assert.Equal("ProgressBar", progress.TypeEx)
@@ -34,6 +35,7 @@ Public Class ProgressBarTest
 
         owner.CloseProgressBar()
         Assert.ThrowsAny(Of Exception)(Function() Client.Forms.Item(progress.UniqueID))
+        Assert.Equal(count, ApplicationAdapter.FormCount)
         Client.Forms.Item(owner.UniqueID).Close()
     End Sub
 

@@ -40,6 +40,8 @@ Namespace Adapters
 
         ' Flag: Has Dispose already been called?
         Private _Disposed As Boolean = False
+        ' Flag: Has Show counted this form in FormCount?
+        Private _Counted As Boolean = False
 
 #End Region
 
@@ -178,6 +180,7 @@ Namespace Adapters
 
                     'Increment form count
                     ApplicationAdapter.FormCount = ApplicationAdapter.FormCount + 1
+                    _Counted = True
 
                     'Recycler
                     ApplicationAdapter.RegisterToRecycle(Me, UniqueID)
@@ -1252,7 +1255,7 @@ Namespace Adapters
 
         ''' <summary>
         ''' Runs once; later calls return at once. FormCount is decremented only when disposing is
-        ''' True.
+        ''' True and Show counted the form.
         ''' </summary>
         Protected Overrides Sub Dispose(ByVal disposing As Boolean)
             ' Check to see if Dispose has already been called.
@@ -1273,11 +1276,11 @@ Namespace Adapters
                 _DesignerForm = Nothing
                 _Form = Nothing
                 _ModalForm = False
-                _ProgressBar = Nothing
+                CloseProgressBar()
                 _SBOApplication = Nothing
                 _FormTypeExAux = Nothing
                 'Decrement form count
-                ApplicationAdapter.FormCount = ApplicationAdapter.FormCount - 1
+                If _Counted Then ApplicationAdapter.FormCount = ApplicationAdapter.FormCount - 1
                 'Close application if necessary
                 If ApplicationAdapter.ExitApplicationAllFormsClosed Then
                     'Try to close application

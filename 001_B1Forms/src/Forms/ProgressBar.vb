@@ -90,11 +90,17 @@ Partial Public Class ProgressBar
     End Sub
 
     Private Sub _SBOApplication_ItemEvent(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean) Handles _SBOApplication.ItemEvent
+        ' An event already on its way when the window was disposed is ignored.
+        If IsDisposed Then Return
         If pVal.BeforeAction Then
-            ' Raised before the unload, and only for this window's own form.
+            ' Raised before the unload, and only for this window's own form. The timer and this
+            ' handler stop with the window, and the window is disposed, which uncounts it.
             If FormUID = SBOForm.UniqueID AndAlso pVal.EventType = SAPbouiCOM.BoEventTypes.et_FORM_UNLOAD Then
                 RaiseEvent OnCloseEvent()
                 Adapters.ApplicationAdapter.RemoveEventFilterEx(BoEventTypes.et_FORM_UNLOAD, FormTypeEx)
+                Me._Timer.Dispose()
+                Me._SBOApplication = Nothing
+                Adapters.ApplicationAdapter.RegisterToRecycle(FormUID)
             End If
         End If
     End Sub

@@ -122,9 +122,10 @@ End Class
 Public Class StatusValues
     Implements IComboBoxValidValuesHandler
     Public Sub AddTo(ByRef cbl As SAPbouiCOM.ComboBox) Implements IComboBoxValidValuesHandler.AddTo
+        ' Not in the order of their values, so a value is never taken for a position.
         cbl.ValidValues.Add("0", "Aberto")
-        cbl.ValidValues.Add("1", "Fechado")
         cbl.ValidValues.Add("2", "Cancelado")
+        cbl.ValidValues.Add("1", "Fechado")
     End Sub
 End Class
 
@@ -158,12 +159,12 @@ Public Class OrderForm
     End Sub
 End Class
 
-''' <summary>Formats and parses as the add-on's users do (pt-BR) on this thread until disposed.</summary>
-Friend Class PtBrCulture
+''' <summary>Formats and parses as a user of this culture does, on this thread until disposed.</summary>
+Friend Class CultureScope
     Implements IDisposable
     Private ReadOnly _Previous As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-    Public Sub New()
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("pt-BR")
+    Public Sub New(Name As String)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Name)
     End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
         Threading.Thread.CurrentThread.CurrentCulture = _Previous
@@ -211,7 +212,7 @@ Public Class ViewModelBaseTests
         Assert.Equal(SAPbouiCOM.BoFormMode.fm_OK_MODE, View.SBOForm.Mode)
         Assert.Equal("OK", Item(Of SAPbouiCOM.IButton)("btnOK").Caption)
         Assert.Equal("Pedido (status: sem modificações)", View.SBOForm.Title)
-        Using New PtBrCulture
+        Using New CultureScope("pt-BR")
             VM.ResetBindings()
             Assert.Equal("Caneta", Item(Of SAPbouiCOM.IEditText)("txtDescription").String)
             Assert.Equal("Caneta", Item(Of SAPbouiCOM.IStaticText)("lblDescription").Caption)
@@ -231,6 +232,10 @@ Public Class ViewModelBaseTests
             Assert.Equal(SAPbouiCOM.BoFormMode.fm_UPDATE_MODE, View.SBOForm.Mode)
             Assert.Equal("Atualizar", Item(Of SAPbouiCOM.IButton)("btnOK").Caption)
             Assert.Equal("Pedido (status: modificado)", View.SBOForm.Title)
+        End Using
+        Using New CultureScope("en-US")
+            VM.ResetBindings()
+            Assert.Equal("1234.5000000000", Item(Of SAPbouiCOM.IEditText)("txtAmount").String)
         End Using
     End Sub
 
@@ -263,7 +268,7 @@ Public Class ViewModelBaseTests
     <Fact>
     Public Sub APersonsEntriesReachTheModel()
         Dim uid = View.UniqueID
-        Using New PtBrCulture
+        Using New CultureScope("pt-BR")
             VM.ResetBindings()
             SAPbouiCOM.Person.Type(uid, "txtDescription", "Lápis")
             Assert.Equal("Lápis", Model.Description)
@@ -294,6 +299,8 @@ Public Class ViewModelBaseTests
         Model.Lines(0).Due = New Date(2025, 3, 1)
         Assert.Equal("20250301", Cells("Due")(0))
 
+        SAPbouiCOM.Person.Type(uid, "txtAmount", "abc")
+        Assert.Equal(Assert.Throws(Of FormatException)(Function() Convert.ChangeType("abc", GetType(Decimal))).Message, SAPbouiCOM.Person.StatusBar)
         SAPbouiCOM.Person.Type(uid, "txtDueDate", "abc")
         Assert.Equal(New Date(2024, 12, 31), Model.Due)
         Model.Due = New Date(2025, 3, 1)
@@ -318,10 +325,18 @@ Public Class ViewModelBaseTests
     Public Sub TheGridsContextMenuAddsAndRemovesLines()
         Dim uid = View.UniqueID
         VM.ResetBindings()
+        ' The same view open twice: only the form that was right-clicked gets the line.
+        Dim other As New OrderForm, otherModel As New OrderModel, otherVM As New ViewModelBase
+        other.Show()
+        otherVM.Init(other, otherModel, other.btnOK)
+        otherVM.AddBinding("grdLines", "Lines", Sub() otherModel.Lines.Add(New LineModel With {.Code = "outro"}))
         Assert.Empty(SAPbouiCOM.Person.RightClick(uid, "txtDescription"))
         Dim shown = SAPbouiCOM.Person.RightClick(uid, "grdLines", "Adicionar nova linha")
         Assert.Equal({"Adicionar nova linha", "Remover linha(s) selecionada(s)"}, shown)
         Assert.Equal({"A1", "A2", "novo"}, Cells("Code"))
+        Assert.Empty(otherModel.Lines)
+        otherVM.Dispose()
+        other.SBOForm.Close()
         Assert.Throws(Of Runtime.InteropServices.COMException)(Function() ApplicationAdapter.GetApplication().Menus.Item(uid & "$$grdLines$$A"))
 
         SAPbouiCOM.Person.RightClick(uid, "grdLines", "Remover linha(s) selecionada(s)")

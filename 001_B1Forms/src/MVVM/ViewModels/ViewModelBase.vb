@@ -178,10 +178,9 @@ Namespace MVVM.ViewModels
                                 Case GetType(B1.Forms.Adapters.ComboBoxAdapter)
                                     Dim adapter As B1.Forms.Adapters.ComboBoxAdapter = itm
                                     SetValidValuesToComboBox(adapter.SBOComboBox, ctrlMapAttr)
-                                    ' psk_Index means the formatted model value is taken as a
-                                    ' position in the valid values, not as a value or a
-                                    ' description.
-                                    adapter.SBOComboBox.Select(GetFormatValue(objValue, formatPattern), SAPbouiCOM.BoSearchKey.psk_Index)
+                                    ' The model holds the chosen value, as a person's choice
+                                    ' writes it back, so the entry is found by its value.
+                                    adapter.SBOComboBox.Select(GetFormatValue(objValue, formatPattern), SAPbouiCOM.BoSearchKey.psk_ByValue)
                                 Case GetType(B1.Forms.Adapters.CheckBoxAdapter)
                                     Dim adapter As B1.Forms.Adapters.CheckBoxAdapter = itm
                                     adapter.Checked = GetBoolean(objValue)
@@ -237,13 +236,12 @@ Namespace MVVM.ViewModels
                 Return String.Empty
             ElseIf vType Is GetType(Decimal) Then
                 Dim d As Decimal = Value
-                ' With no pattern, ten decimals are shown and every "." is removed. Under a
-                ' culture that uses "." for grouping, 1234.5 gives "1.234,5000000000" and then
-                ' "1234,5000000000".
-                Return If(String.IsNullOrEmpty(FormatPattern), FormatNumber(d, 10).Replace(".", ""), d.ToString(FormatPattern))
+                ' With no pattern, ten decimals are shown and the culture's group separator is
+                ' removed. Under pt-BR, 1234.5 gives "1.234,5000000000" and then "1234,5000000000".
+                Return If(String.IsNullOrEmpty(FormatPattern), FormatNumber(d, 10).Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, ""), d.ToString(FormatPattern))
             ElseIf vType Is GetType(Double) Then
                 Dim d As Double = Value
-                Return If(String.IsNullOrEmpty(FormatPattern), FormatNumber(d, 10).Replace(".", ""), d.ToString(FormatPattern))
+                Return If(String.IsNullOrEmpty(FormatPattern), FormatNumber(d, 10).Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, ""), d.ToString(FormatPattern))
             End If
 
             ' Any other type goes through VB's implicit conversion to String.
@@ -480,7 +478,7 @@ Namespace MVVM.ViewModels
                     SetValueToModel(ControlName, value)
                 End If
             Catch ex As Exception
-                Console.WriteLine(ex.Message)
+                _SBOApplication.SetStatusBarMessage(ex.Message, SAPbouiCOM.BoMessageTime.bmt_Short, True)
             End Try
         End Sub
 
@@ -500,8 +498,11 @@ Namespace MVVM.ViewModels
                 ' SetValueToSingleControls. This name is what keeps that call from rewriting the
                 ' source control.
                 _ModifierControlName = ControlName
-                objProperty.SetValue(_Model, v)
-                _ModifierControlName = Nothing
+                Try
+                    objProperty.SetValue(_Model, v)
+                Finally
+                    _ModifierControlName = Nothing
+                End Try
             End If
         End Sub
 
@@ -544,9 +545,12 @@ Namespace MVVM.ViewModels
                 ' DataTable.
                 _ModifierListName = ListName
                 _ModifierListPropertyName = ListPropertyName
-                objProperty.SetValue(objListValue, v)
-                _ModifierListName = Nothing
-                _ModifierListPropertyName = Nothing
+                Try
+                    objProperty.SetValue(objListValue, v)
+                Finally
+                    _ModifierListName = Nothing
+                    _ModifierListPropertyName = Nothing
+                End Try
             End If
         End Sub
 #Region "Implementação da Interface IBindList para setar valores nas listas do Model"
@@ -568,10 +572,11 @@ Namespace MVVM.ViewModels
                     ElseIf pVal.MenuUID = "1282" Then
                         RaiseSetupAddAfterAction()
                     End If
-                    If pVal.MenuUID.Contains("$$") Then
+                    If pVal.MenuUID.Contains("$$") AndAlso pVal.MenuUID.Split("$"c)(0) = _View.UniqueID Then
                         ' Split on single "$": for form "F1", grid "grd" and mode "A", the ID
-                        ' "F1$$grd$$A" yields F1, "", grd, "", A. Index 2 is the grid and index 4
-                        ' is the mode, so form and grid UIDs must not contain "$".
+                        ' "F1$$grd$$A" yields F1, "", grd, "", A. Index 0 is the form, so only its
+                        ' view model acts; index 2 is the grid and index 4 is the mode, so form and
+                        ' grid UIDs must not contain "$".
                         Dim GridUID As String = pVal.MenuUID.Split("$"c)(2)
                         Dim bind = (From x In _BindingList Where x.ControlName = GridUID).FirstOrDefault
                         If Not bind Is Nothing AndAlso Not bind.AddNewEmptyInstanceToListHandler Is Nothing Then

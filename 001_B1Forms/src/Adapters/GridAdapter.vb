@@ -823,7 +823,7 @@ Namespace Adapters
 
             Using p_dt_Table As New MVVM.Adapters.DataTableAdapter(Me.SBOForm,
                                                                    DataSourceName,
-                                                                   Items.GetType().GenericTypeArguments(0))
+                                                                   If(Items.GetType().IsArray, Items.GetType().GetElementType(), Items.GetType().GenericTypeArguments(0)))
 
                 'Create Table
                 p_dt_Table.Fill(Items, Nothing)

@@ -722,9 +722,9 @@ Namespace Adapters
         End Property
 
         <Browsable(False), Localizable(False), Obsolete("Não compatível com SAPbo")> _
-        Public Overloads ReadOnly Property TextAlign As System.Windows.Forms.HorizontalAlignment
+        Public Overloads ReadOnly Property TextAlign As System.Drawing.ContentAlignment
             Get
-                Return CType(MyBase.TextAlign, System.Windows.Forms.HorizontalAlignment)
+                Return MyBase.TextAlign
             End Get
         End Property
 

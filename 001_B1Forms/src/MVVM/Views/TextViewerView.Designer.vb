@@ -59,7 +59,7 @@ Namespace MVVM.Views
             Me.btnFechar.DisplayDesc = False
             Me.btnFechar.FontSize = -1
             Me.btnFechar.FromPane = Nothing
-            Me.btnFechar.Image = Global.Microsoft.VisualBasic.Constants.vbCrLf + "            Me.btnUP.LinkTo = "
+            Me.btnFechar.Image = ""
             Me.btnFechar.LinkTo = ""
             Me.btnFechar.Location = New System.Drawing.Point(13, 434)
             Me.btnFechar.Name = "btnFechar"

@@ -335,9 +335,10 @@ namespace LANVENO
 					break;
 			}
 			try {
-				RegistryKey newKey = key.OpenSubKey(Key);
-				if (newKey != null) {
-					returnValue = Convert.ToString(newKey.GetValue(ValueName));
+				using (RegistryKey newKey = key.OpenSubKey(Key)) {
+					if (newKey != null) {
+						returnValue = Convert.ToString(newKey.GetValue(ValueName));
+					}
 				}
 			} catch (Exception ex) {
 				ErrInfo = ex.Message;
@@ -396,7 +397,8 @@ namespace LANVENO
 					SubKey = ParentKey.CreateSubKey(SubKeyName);
 				}
 				//Store the new Value and set return value
-				SubKey.SetValue(ValueName, Value);
+				using (SubKey)
+					SubKey.SetValue(ValueName, Value);
 			} catch (Exception) {
 				//Set the return value to false so calling function knows we failed
 				return false;
@@ -420,20 +422,21 @@ namespace LANVENO
 			using (var myAssembly = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(_NamespaceAddon + "." + oldName)) {
 				if (System.IO.File.Exists(pathtempName))
 					System.IO.File.Delete(pathtempName);
-				var tempStream = System.IO.File.Create(pathtempName);
+				using (var tempStream = System.IO.File.Create(pathtempName)) {
 
-				if ((myAssembly == null)) {
-					MsgBox("The project is missing '" + oldName + "' as an embeded resource, please read the ReadMe.html, " + "in this sample folder, for further info...", MsgBoxStyle.Critical, "Erro");
-					GC.Collect();
-					System.Windows.Forms.Application.Exit();
-					Close();
-					Environment.Exit(0);
+					if ((myAssembly == null)) {
+						MsgBox("The project is missing '" + oldName + "' as an embeded resource, please read the ReadMe.html, " + "in this sample folder, for further info...", MsgBoxStyle.Critical, "Erro");
+						GC.Collect();
+						System.Windows.Forms.Application.Exit();
+						Close();
+						Environment.Exit(0);
+					}
+
+					byte[] tempReader = new byte[(int)myAssembly.Length + 1];
+					myAssembly.Read(tempReader, 0, (int)myAssembly.Length);
+					tempStream.Write(tempReader, 0, (int)myAssembly.Length);
+					tempStream.Close();
 				}
-
-				byte[] tempReader = new byte[(int)myAssembly.Length + 1];
-				myAssembly.Read(tempReader, 0, (int)myAssembly.Length);
-				tempStream.Write(tempReader, 0, (int)myAssembly.Length);
-				tempStream.Close();
 				if (File.Exists(pathnewName))
 					File.Delete(pathnewName);
 				File.Move(pathtempName, pathnewName);

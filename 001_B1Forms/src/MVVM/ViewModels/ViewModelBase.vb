@@ -478,7 +478,8 @@ Namespace MVVM.ViewModels
                     SetValueToModel(ControlName, value)
                 End If
             Catch ex As Exception
-                _SBOApplication.SetStatusBarMessage(ex.Message, SAPbouiCOM.BoMessageTime.bmt_Short, True)
+                ' The item event handler that called this shows it on the status bar.
+                Throw
             End Try
         End Sub
 

@@ -20,10 +20,10 @@ Namespace Adapters
         ''' do not show designed values before then.
         ''' </summary>
         Private _Item As SAPbouiCOM.IItem = New Interfaces.SBOItem()
-        Private _CheckBox As SAPbouiCOM.ICheckBox = New Interfaces.SBOSBOCheckBox()
+        Private _CheckBox As SAPbouiCOM.ICheckBox = New Interfaces.SBOCheckBox()
 
         Private _DesignerItem As SAPbouiCOM.IItem = New Interfaces.SBOItem()
-        Private _DesignerCheckBox As SAPbouiCOM.ICheckBox = New Interfaces.SBOSBOCheckBox()
+        Private _DesignerCheckBox As SAPbouiCOM.ICheckBox = New Interfaces.SBOCheckBox()
 
         Private _Form As SAPbouiCOM.IForm
         Private _SBOApplication As SAPbouiCOM.Application

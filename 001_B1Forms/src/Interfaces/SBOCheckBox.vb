@@ -1,5 +1,5 @@
 Namespace Interfaces
-Public Class SBOSBOCheckBox
+Public Class SBOCheckBox
     Implements SAPbouiCOM.ICheckBox
     Private _Caption As String
     Private _Checked As Boolean

@@ -68,7 +68,7 @@ Namespace Adapters
                 _SBOApplication = ApplicationAdapter.GetApplication()
 
                 'Get form if already opened
-                form = FormExists()
+                form = GetOpenForm()
 
                 'Check if alredy opened
                 If form IsNot Nothing Then
@@ -110,10 +110,10 @@ Namespace Adapters
                         ' Item "1" is added hidden at 6,6 before any child control, so that
                         ' DefButton = "1" below names an existing item. The cached XML contains
                         ' it, so the cached path does not add it again.
-                        Dim _MyControl As SAPbouiCOM.Item = _Form.Items.Add("1", SAPbouiCOM.BoFormItemTypes.it_BUTTON)
-                        _MyControl.Visible = False
-                        _MyControl.Top = 6
-                        _MyControl.Left = 6
+                        Dim defaultButton As SAPbouiCOM.Item = _Form.Items.Add("1", SAPbouiCOM.BoFormItemTypes.it_BUTTON)
+                        defaultButton.Visible = False
+                        defaultButton.Top = 6
+                        defaultButton.Left = 6
 
                         'Position form in the center of desktop
                         LocationCenterByDesktop()
@@ -122,10 +122,10 @@ Namespace Adapters
                         LoadProperties(_DesignerForm, _Form)
 
                         'Preserve previus visible state
-                        Dim _previusVisibleState = _DesignerForm.Visible
+                        Dim previousVisibleState = _DesignerForm.Visible
 
                         'Preserve previus window state
-                        Dim _previusWindowsState = _DesignerForm.State
+                        Dim previousWindowState = _DesignerForm.State
 
                         'SBO Form definition is now SBO Application form
                         _DesignerForm = _Form
@@ -134,12 +134,12 @@ Namespace Adapters
                         LoadControls()
 
                         'Update with properties from 'Windows Form'
-                        _Form.State = _previusWindowsState
+                        _Form.State = previousWindowState
                         ' State and Visible come from values saved from the designer object before
                         ' the swap above. Centering had to run before LoadProperties, because the
                         ' Location setter writes Left and Top into _DesignerForm and
                         ' LoadProperties copies them onto the screen.
-                        _Form.Visible = _previusVisibleState
+                        _Form.Visible = previousVisibleState
                         ' Overrides any DefButton that LoadProperties copied. It names the hidden
                         ' button "1" added above, so the default button always exists on a newly
                         ' built screen.
@@ -198,7 +198,7 @@ Namespace Adapters
         ''' Forms.Item throws for an unknown id. Any exception, not only a missing id, is treated as
         ''' "not open".
         ''' </summary>
-        Private Function FormExists() As SAPbouiCOM.Form
+        Private Function GetOpenForm() As SAPbouiCOM.Form
             Dim ret As SAPbouiCOM.Form
             Try
                 ret = _SBOApplication.Forms.Item(UniqueID)
@@ -401,13 +401,12 @@ Namespace Adapters
                 ' VB "/" yields a Double, which is rounded when assigned to Integer. With a
                 ' desktop 900 high and a control 400 high: (900 - 130 - 400) / 2 = 185. The 130 is
                 ' taken off the height only.
-                Dim DesktopHeight As Integer = (SBOApplication.Desktop.Height - 130 - (Size.Height)) / 2
+                Dim centeredTop As Integer = (SBOApplication.Desktop.Height - 130 - (Size.Height)) / 2
                 ' With a desktop 1280 wide and a control 600 wide: (1280 - 600) / 2 = 340.
-                Dim DesktopWidth As Integer = (SBOApplication.Desktop.Width - (Size.Width)) / 2
-                Dim newLocationPoint As New Point(DesktopWidth, DesktopHeight)
+                Dim centeredLeft As Integer = (SBOApplication.Desktop.Width - (Size.Width)) / 2
                 ' Goes through the Location setter, which also writes Left and Top into
                 ' _DesignerForm.
-                Location = newLocationPoint
+                Location = New Point(centeredLeft, centeredTop)
             End If
         End Sub
 
@@ -640,7 +639,7 @@ Namespace Adapters
 
         ''' <summary>
         ''' Generated from Name on first read and kept for the life of the instance, including after
-        ''' Dispose. Show, FormExists, the cache replace and the event handler all compare against
+        ''' Dispose. Show, GetOpenForm, the cache replace and the event handler all compare against
         ''' this value.
         ''' </summary>
         Public ReadOnly Property UniqueID As String

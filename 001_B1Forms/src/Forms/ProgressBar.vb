@@ -11,7 +11,7 @@ Partial Public Class ProgressBar
     Private _Picture As SAPbouiCOM.PictureBox
     Public Event OnCloseEvent()
     Private _OnePercent As Decimal
-    Private Tmr As Date
+    Private _StartTime As Date
 
     Public Sub New()
         MyBase.New()
@@ -58,20 +58,18 @@ Partial Public Class ProgressBar
         Me._Timer.Interval = 500
         Me._Timer.Enabled = True
         ' Start time for the elapsed-time label.
-        Tmr = DateTime.Now
+        _StartTime = DateTime.Now
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub _Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _Timer.Tick
         Try
             ' Only hours, minutes and seconds are shown, so a run of 25 hours reads 01:00:00.
-            Dim ts As TimeSpan = Now.Subtract(Me.Tmr)
-            Dim S = String.Format("Em execução. Tempo decorrido: {0}:{1}:{2}", _
+            Dim ts As TimeSpan = Now.Subtract(Me._StartTime)
+            Me.lblTime.Text = String.Format("Em execução. Tempo decorrido: {0}:{1}:{2}", _
                                            ts.Hours.ToString.PadLeft(2, "0"c), _
                                            ts.Minutes.ToString.PadLeft(2, "0"c), _
                                            ts.Seconds.ToString.PadLeft(2, "0"c))
-
-            Me.lblTime.Text = S
             System.Windows.Forms.Application.DoEvents()
         Catch
         End Try
@@ -82,10 +80,10 @@ Partial Public Class ProgressBar
         ' A value of zero or less leaves the bar as it is. A positive MaxValue also keeps the
         ' division from failing.
         If ProgressBarCurrentValue > 0 AndAlso MaxValue > 0 Then
-            Dim TraProgress As Decimal = Decimal.Divide(ProgressBarCurrentValue * 100, MaxValue)
+            Dim percent As Decimal = Decimal.Divide(ProgressBarCurrentValue * 100, MaxValue)
             ' For example, 30 of 60 gives 50 percent, and 50 × 4.93 = 246.5, which Convert.ToInt32
             ' rounds to even, giving 246.
-            Me._Picture.Item.Width = Convert.ToInt32(Decimal.Multiply(TraProgress, Me._OnePercent))
+            Me._Picture.Item.Width = Convert.ToInt32(Decimal.Multiply(percent, Me._OnePercent))
         End If
     End Sub
 

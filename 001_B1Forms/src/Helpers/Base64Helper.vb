@@ -6,15 +6,13 @@ Public Class Base64Helper
   ''' </summary>
   Public Shared Function Encode(ByVal str As String) As String
     Dim bytes As Byte() = Encoding.UTF8.GetBytes(str)
-    Dim base64 As String = Convert.ToBase64String(bytes)
-    Return base64
+    Return Convert.ToBase64String(bytes)
   End Function
 
   Public Shared Function Decode(ByVal str As String) As String
     ' Throws on input that is not valid Base64.
     Dim bytes As Byte() = Convert.FromBase64String(str)
-    Dim conv As String = Encoding.UTF8.GetString(bytes)
-    Return conv
+    Return Encoding.UTF8.GetString(bytes)
   End Function
 End Class
 End Namespace

@@ -66,8 +66,8 @@ Namespace Adapters
             _Form = SBOForm
             SetWithEvents()
             ' A Nothing result is taken to mean the item does not exist yet on SBOForm.
-            Dim o As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
-            If o Is Nothing Then
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            If existingItem Is Nothing Then
                 ' Specific is read only after Add, because the button object exists only once the
                 ' item has been added.
                 _Item = _Form.Items.Add(Me.Name, BoFormItemTypes.it_BUTTON)
@@ -86,7 +86,7 @@ Namespace Adapters
             Else
                 ' An existing item keeps its own settings. Nothing from the designer fields is
                 ' copied onto it; the control adopts the item as it is.
-                _Item = o
+                _Item = existingItem
                 _Button = _Item.Specific
 
                 _DesignerItem = _Item
@@ -105,8 +105,8 @@ Namespace Adapters
             _SBOApplication = ApplicationAdapter.GetApplication()
             _Form = SBOForm
             SetWithEvents()
-            Dim o As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
-            If o Is Nothing Then
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            If existingItem Is Nothing Then
                 ' The offsets are added to the design-time position before it is copied. Example:
                 ' designer Top 10 with InitTop 100 gives the item Top 110. This changes
                 ' _DesignerItem itself, which is replaced right after, so the offset is applied
@@ -126,7 +126,7 @@ Namespace Adapters
                 _DesignerItem = _Item
                 _DesignerButton = _Button
             Else
-                _Item = o
+                _Item = existingItem
                 _Button = _Item.Specific
 
                 _DesignerItem = _Item

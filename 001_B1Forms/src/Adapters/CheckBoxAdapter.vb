@@ -61,9 +61,9 @@ Namespace Adapters
             ' If the form already has an item with this name, it is reused as is. The designed
             ' layout, values and data binding are not applied again, and no second data source is
             ' added.
-            Dim __item = ApplicationAdapter.GetItem(SBOForm, Me.Name)
-            If __item Is Nothing Then
-                _Item = CType(_Form.Items, SAPbouiCOM.IItems).Add(Me.Name, SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
+            Dim existingItem = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            If existingItem Is Nothing Then
+                _Item = _Form.Items.Add(Me.Name, SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
                 _CheckBox = _Item.Specific
 
                 LoadProperties(_DesignerItem, _Item)
@@ -75,7 +75,7 @@ Namespace Adapters
                 _DesignerItem = _Item
                 _DesignerCheckBox = _CheckBox
             Else
-                _Item = __item
+                _Item = existingItem
                 _CheckBox = _Item.Specific
 
                 _DesignerItem = _Item
@@ -97,15 +97,15 @@ Namespace Adapters
 
             SetWithEvents()
 
-            Dim __item = ApplicationAdapter.GetItem(SBOForm, Me.Name)
-            If __item Is Nothing Then
+            Dim existingItem = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            If existingItem Is Nothing Then
                 ' The panel origin is added to the designed position before the copy, so the new
                 ' item sits at InitLeft/InitTop plus its designed offset. The Else branch never
                 ' applies the offset to an existing item.
                 _DesignerItem.Top += InitTop
                 _DesignerItem.Left += InitLeft
 
-                _Item = CType(_Form.Items, SAPbouiCOM.IItems).Add(Me.Name, SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
+                _Item = _Form.Items.Add(Me.Name, SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
                 _CheckBox = _Item.Specific
 
                 LoadProperties(_DesignerItem, _Item)
@@ -118,7 +118,7 @@ Namespace Adapters
                 _DesignerItem = _Item
                 _DesignerCheckBox = _CheckBox
             Else
-                _Item = __item
+                _Item = existingItem
                 _CheckBox = _Item.Specific
 
                 _DesignerItem = _Item
@@ -156,22 +156,22 @@ Namespace Adapters
         End Sub
 
         Public Sub LoadCheckbox(ByVal DesignerObj As SAPbouiCOM.ICheckBox, ByVal ConcreteObj As SAPbouiCOM.ICheckBox)
-            Dim _DS As String = DataSourceUID
-            If String.IsNullOrEmpty(_DS) Then
+            Dim uid As String = DataSourceUID
+            If String.IsNullOrEmpty(uid) Then
                 ' Builds the user data source UID from "DS" and the control name, cut to 10
                 ' characters. For example, "chkActive" gives "DSchkActive", which is cut to
                 ' "DSchkActiv". Two names that share their first eight characters map to the same
                 ' UID.
-                _DS = Mid(String.Format("DS{0}", Name), 1, 10)
+                uid = Mid(String.Format("DS{0}", Name), 1, 10)
                 ' This uses SBOForm, so LoadCheckbox only works after a load method has set _Form.
                 ' The data source is created with the TypeDataSource type and a size of 254.
-                SBOForm.DataSources.UserDataSources.Add(_DS, Me.TypeDataSource, 254)
+                SBOForm.DataSources.UserDataSources.Add(uid, Me.TypeDataSource, 254)
             End If
 
             ' The box is bound before Caption and Checked are copied. When DataSourceUID is empty,
             ' the generated user data source is bound together with whatever DataSourceTableName
             ' holds.
-            ConcreteObj.DataBind.SetBound(True, DataSourceTableName, _DS)
+            ConcreteObj.DataBind.SetBound(True, DataSourceTableName, uid)
 
             ConcreteObj.Caption = DesignerObj.Caption
             ConcreteObj.Checked = DesignerObj.Checked

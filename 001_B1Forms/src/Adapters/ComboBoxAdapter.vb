@@ -85,7 +85,7 @@ Namespace Adapters
             Me.Multiline = True
             MyBase.Height = 14
             Me.BorderStyle = BorderStyle.None
-            MyBase.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer))
+            MyBase.BackColor = System.Drawing.Color.FromArgb(255, 255, 128)
         End Sub
 
 #Region "LoadControl"

@@ -65,8 +65,8 @@ Namespace Adapters
             SetWithEvents()
 
             'Verifica se o objeto já está instanciado ou não
-            Dim Obj As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
-            If Obj Is Nothing Then
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            If existingItem Is Nothing Then
 
                 'Create Objects
                 _Item = SBOForm.Items.Add(Me.Name, BoFormItemTypes.it_GRID)
@@ -84,7 +84,7 @@ Namespace Adapters
             Else
 
                 'Object is instanciated
-                _Item = CType(Obj, IItem)
+                _Item = CType(existingItem, IItem)
                 _Grid = CType(_Item.Specific, IGrid)
 
                 _DesignerItem = _Item
@@ -112,10 +112,10 @@ Namespace Adapters
             'Realiza a criação do objeto WithEvents
             SetWithEvents()
 
-            Dim Obj As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
 
             'Verifica se o objeto já está instanciado ou não
-            If Obj Is Nothing Then
+            If existingItem Is Nothing Then
 
                 'Coloca o objeto no painel selecionado
                 _DesignerItem.Top = _DesignerItem.Top + InitTop
@@ -141,7 +141,7 @@ Namespace Adapters
             Else
 
                 'Object is instanciated
-                _Item = CType(Obj, IItem)
+                _Item = CType(existingItem, IItem)
                 _Grid = CType(_Item.Specific, IGrid)
 
                 _DesignerItem = _Item
@@ -821,18 +821,18 @@ Namespace Adapters
                 Me.SBOGrid.DataTable = Nothing
             End If
 
-            Using p_dt_Table As New MVVM.Adapters.DataTableAdapter(Me.SBOForm,
+            Using tableAdapter As New MVVM.Adapters.DataTableAdapter(Me.SBOForm,
                                                                    DataSourceName,
                                                                    If(Items.GetType().IsArray, Items.GetType().GetElementType(), Items.GetType().GenericTypeArguments(0)))
 
                 'Create Table
-                p_dt_Table.Fill(Items, Nothing)
+                tableAdapter.Fill(Items, Nothing)
                 ' The table is bound before the columns are configured, because the grid's columns
                 ' come from its DataTable.
-                Me.SBOGrid.DataTable = p_dt_Table.DataTable
+                Me.SBOGrid.DataTable = tableAdapter.DataTable
 
                 'ConfigGrid
-                p_dt_Table.ConfigGridColumns(CType(Me.SBOGrid, SAPbouiCOM.Grid))
+                tableAdapter.ConfigGridColumns(CType(Me.SBOGrid, SAPbouiCOM.Grid))
                 ' This always overrides the SelectionMode set in the designer.
                 Me.SBOGrid.SelectionMode = SAPbouiCOM.BoMatrixSelect.ms_Auto
 

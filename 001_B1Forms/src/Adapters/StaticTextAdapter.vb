@@ -66,9 +66,9 @@ Namespace Adapters
 
             ' If the form already has an item with this name, that item is bound as it is and the
             ' designer values are not copied onto it.
-            Dim Obj = ApplicationAdapter.GetItem(SBOForm, MyBase.Name)
+            Dim existingItem = ApplicationAdapter.GetItem(SBOForm, MyBase.Name)
 
-            If Obj Is Nothing Then
+            If existingItem Is Nothing Then
 
                 Me._Item = Me._Form.Items.Add(Me.Name, BoFormItemTypes.it_STATIC)
                 Me._StaticText = Me._Item.Specific
@@ -85,7 +85,7 @@ Namespace Adapters
 
             Else
 
-                Me._Item = CType(Obj, SAPbouiCOM.IItem)
+                Me._Item = CType(existingItem, SAPbouiCOM.IItem)
                 Me._StaticText = Me._Item.Specific
                 Me._DesignerItem = Me._Item
                 Me._DesignerStaticText = Me._StaticText
@@ -105,9 +105,9 @@ Namespace Adapters
             Me._Form = SBOForm
             SetWithEvents()
 
-            Dim Obj = ApplicationAdapter.GetItem(SBOForm, MyBase.Name)
+            Dim existingItem = ApplicationAdapter.GetItem(SBOForm, MyBase.Name)
 
-            If Obj Is Nothing Then
+            If existingItem Is Nothing Then
 
                 ' The offset goes into the designer values before they are copied. An item that
                 ' already exists on the form is not shifted.
@@ -125,7 +125,7 @@ Namespace Adapters
 
             Else
 
-                Me._Item = CType(Obj, SAPbouiCOM.IItem)
+                Me._Item = CType(existingItem, SAPbouiCOM.IItem)
                 Me._StaticText = Me._Item.Specific
                 Me._DesignerItem = Me._Item
                 Me._DesignerStaticText = Me._StaticText

@@ -55,10 +55,7 @@ Namespace MVVM.Adapters
         ''' </summary>
         Private Sub AddColumns()
             Dim ColsProperties = _ListItemType.GetProperties() _
-                                             .Where(Function(p)
-                                                        Dim ret = p.CustomAttributes.Any(Function(x) x.AttributeType Is GetType(ControlMap))
-                                                        Return ret
-                                                    End Function) _
+                                             .Where(Function(p) p.CustomAttributes.Any(Function(x) x.AttributeType Is GetType(ControlMap))) _
                                              .Select(Function(p)
                                                          Return New With {.Property = p, .ColumnMap = DirectCast(p.GetCustomAttribute(GetType(ControlMap)), ControlMap)}
                                                      End Function)
@@ -152,9 +149,9 @@ Namespace MVVM.Adapters
             Dim runtimetype As System.Type = Items(0).GetType
             Dim selftype As System.Type = MyBase.GetType
             ' Looked up by name, so AddItemsByExpression must stay public and not be overloaded.
-            Dim onAddItemsByExpression As System.Reflection.MethodInfo = selftype.GetMethod("AddItemsByExpression")
-            Dim generic_onAddItemsByExpression = onAddItemsByExpression.MakeGenericMethod(New System.Type() {runtimetype})
-            generic_onAddItemsByExpression.Invoke(Me, New Object() {Items, PropertyChanged})
+            Dim addItemsMethod As System.Reflection.MethodInfo = selftype.GetMethod("AddItemsByExpression")
+            Dim genericAddItemsMethod = addItemsMethod.MakeGenericMethod(New System.Type() {runtimetype})
+            genericAddItemsMethod.Invoke(Me, New Object() {Items, PropertyChanged})
 
         End Sub
 
@@ -171,7 +168,7 @@ Namespace MVVM.Adapters
                 Dim dtExpr As ParameterExpression = Expression.Variable(GetType(SAPbouiCOM.DataTable), "dt")
                 Dim expressions As New List(Of Expression)
                 For i As Integer = 0 To _DataTable.Columns.Count - 2
-                    Dim col As SAPbouiCOM.DataColumn = _DataTable.Columns.Cast(Of Object)().ElementAtOrDefault(i)
+                    Dim col As SAPbouiCOM.DataColumn = _DataTable.Columns.Item(i)
                     Dim col_name_const = Expression.Constant(col.Name)
                     ' Patterns are read once from the list item type and baked in as constants.
                     Dim col_fmt_const = Expression.Constant(Me.GetFormatPattern(col.Name))
@@ -179,15 +176,13 @@ Namespace MVVM.Adapters
                     Dim callExpr = Expression.Call(setValueInfo, col_name_const, rowIndexExpr, prop, col_fmt_const, dtExpr)
                     expressions.Add(callExpr)
                 Next
-                Dim arsExpr As ParameterExpression() = {paramExpr, rowIndexExpr, dtExpr}
+                Dim parameterExprs As ParameterExpression() = {paramExpr, rowIndexExpr, dtExpr}
                 Dim blk As BlockExpression = Expression.Block(expressions.ToArray)
-                Dim lambda As Expression(Of Action(Of T, Integer, SAPbouiCOM.DataTable)) = Expression.Lambda(Of Action(Of T, Integer, SAPbouiCOM.DataTable))(blk, arsExpr)
+                Dim lambda As Expression(Of Action(Of T, Integer, SAPbouiCOM.DataTable)) = Expression.Lambda(Of Action(Of T, Integer, SAPbouiCOM.DataTable))(blk, parameterExprs)
                 Dim action As Action(Of T, Integer, SAPbouiCOM.DataTable) = lambda.Compile
                 For Each Item In Items
-                    Dim item_aux As Object
                     Dim item_NotifyPropertyChanged As INotifyPropertyChanged
-                    item_aux = Item
-                    item_NotifyPropertyChanged = TryCast(item_aux, INotifyPropertyChanged)
+                    item_NotifyPropertyChanged = TryCast(Item, INotifyPropertyChanged)
                     If item_NotifyPropertyChanged IsNot Nothing Then
                         ' Removing first keeps one subscription per item when the same items are
                         ' filled again.
@@ -196,8 +191,8 @@ Namespace MVVM.Adapters
                     End If
                     ' Adds one row; the new row is always the last index.
                     _DataTable.Rows.Add(1)
-                    Dim i As Integer = _DataTable.Rows.Count - 1
-                    action.Invoke(item_aux, i, _DataTable)
+                    Dim rowIndex As Integer = _DataTable.Rows.Count - 1
+                    action.Invoke(Item, rowIndex, _DataTable)
                 Next
             End If
         End Sub
@@ -223,8 +218,7 @@ Namespace MVVM.Adapters
         End Function
 
         Public Shared Sub SetValue(ColName As String, Index As Integer, RawValue As Object, FormatPattern As String, Dt As SAPbouiCOM.DataTable)
-            Dim Val = GetNormalizedValue(RawValue, FormatPattern)
-            Dt.SetValue(ColName, Index, Val)
+            Dt.SetValue(ColName, Index, GetNormalizedValue(RawValue, FormatPattern))
         End Sub
 
         ''' <summary>
@@ -235,12 +229,12 @@ Namespace MVVM.Adapters
                                                    FormatPattern As String) As Object
             If RawValue Is Nothing Then Return String.Empty
 
-            Dim rtt = RawValue.GetType()
-            Dim tt As Type = Nullable.GetUnderlyingType(rtt)
-            If tt Is Nothing Then
-                tt = rtt
+            Dim rawType = RawValue.GetType()
+            Dim valueType As Type = Nullable.GetUnderlyingType(rawType)
+            If valueType Is Nothing Then
+                valueType = rawType
             End If
-            If tt Is GetType(Decimal) Then
+            If valueType Is GetType(Decimal) Then
                 If String.IsNullOrEmpty(FormatPattern) Then
                     ' Without a pattern, a Decimal goes in as a Double to suit the ft_Sum column
                     ' inferred for it.
@@ -250,7 +244,7 @@ Namespace MVVM.Adapters
                     ' under en-US culture.
                     Return Decimal.Parse(RawValue).ToString(FormatPattern)
                 End If
-            ElseIf tt Is GetType(DateTime) OrElse tt Is GetType(Date) Then
+            ElseIf valueType Is GetType(DateTime) OrElse valueType Is GetType(Date) Then
                 Dim d As DateTime = RawValue
                 Console.WriteLine(d)
                 ' Dates on or before 1900-01-01, including an unset DateTime, give an empty cell.
@@ -265,7 +259,7 @@ Namespace MVVM.Adapters
                 Else
                     Return String.Empty
                 End If
-            ElseIf tt Is GetType(Boolean) Then
+            ElseIf valueType Is GetType(Boolean) Then
                 ' Booleans are stored as "Y" or "N".
                 Return If(CType(RawValue, Boolean), "Y", "N")
             Else

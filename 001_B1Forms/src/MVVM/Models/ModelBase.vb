@@ -52,17 +52,17 @@ Namespace MVVM.Models
             Dim properties = Me.GetType.GetProperties
             ' Only ObservableCollection(Of X) where X derives directly from ModelBase; deeper
             ' subclasses are not reached.
-            Dim ObservableCollections = properties.Where(Function(pro) pro.PropertyType.IsGenericType AndAlso pro.PropertyType.GetGenericTypeDefinition Is GetType(ObjectModel.ObservableCollection(Of )) AndAlso pro.PropertyType.GetGenericArguments.FirstOrDefault.BaseType Is GetType(ModelBase)).Select(Function(pro) pro)
-            If ObservableCollections IsNot Nothing AndAlso ObservableCollections.Count > 0 Then
-                For Each pi As System.Reflection.PropertyInfo In ObservableCollections
-                    Dim Item As Object = pi.GetValue(Me, Nothing)
+            Dim collectionProperties = properties.Where(Function(pro) pro.PropertyType.IsGenericType AndAlso pro.PropertyType.GetGenericTypeDefinition Is GetType(ObjectModel.ObservableCollection(Of )) AndAlso pro.PropertyType.GetGenericArguments.FirstOrDefault.BaseType Is GetType(ModelBase))
+            If collectionProperties IsNot Nothing AndAlso collectionProperties.Count > 0 Then
+                For Each pi As System.Reflection.PropertyInfo In collectionProperties
+                    Dim collection As Object = pi.GetValue(Me, Nothing)
                     ' Only items present now are affected; items added later keep their own
                     ' watching state.
-                    If Item IsNot Nothing AndAlso Item.Count > 0 Then
-                        For Each ModelB As Object In Item
-                            Dim b As ModelBase = TryCast(ModelB, ModelBase)
-                            If b IsNot Nothing Then
-                                b.SetWatchingChangesOn(Value)
+                    If collection IsNot Nothing AndAlso collection.Count > 0 Then
+                        For Each element As Object In collection
+                            Dim childModel As ModelBase = TryCast(element, ModelBase)
+                            If childModel IsNot Nothing Then
+                                childModel.SetWatchingChangesOn(Value)
                             End If
                         Next
                     End If

@@ -141,7 +141,7 @@ Namespace MVVM.ViewModels
         ''' <param name="sender"></param>
         ''' <param name="e"></param>
         ''' <remarks>Esse evento acontece automaticamente quando INotifyPropertyChanged é implementado</remarks>
-        Private Sub _ModelBase_PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Handles _Model.PropertyChanged
+        Private Sub _Model_PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Handles _Model.PropertyChanged
             Try
                 _View.SBOForm.Freeze(True)
                 If _Disposed Then Return
@@ -202,14 +202,14 @@ Namespace MVVM.ViewModels
             End If
         End Sub
 
-        Private Sub SetValidValuesToComboBox(ByRef cba As SAPbouiCOM.ComboBox, Map As ControlMap)
-            If cba.ValidValues Is Nothing OrElse cba.ValidValues.Count = 0 Then
+        Private Sub SetValidValuesToComboBox(ByRef comboBox As SAPbouiCOM.ComboBox, Map As ControlMap)
+            If comboBox.ValidValues Is Nothing OrElse comboBox.ValidValues.Count = 0 Then
                 ' A combo with no valid values needs a ControlMap attribute whose handler type has
                 ' a parameterless constructor and implements IComboBoxValidValuesHandler. If the
                 ' type does not implement it, nothing is added. Values are loaded only once, while
                 ' the combo is empty.
                 Dim Provider As MVVM.Adapters.IComboBoxValidValuesHandler = TryCast(Activator.CreateInstance(Map.ColumnValidValuesHandler), MVVM.Adapters.IComboBoxValidValuesHandler)
-                If Not Provider Is Nothing Then Provider.AddTo(cba)
+                If Not Provider Is Nothing Then Provider.AddTo(comboBox)
             End If
         End Sub
 
@@ -337,28 +337,28 @@ Namespace MVVM.ViewModels
                 Dim bindsList = From b In _BindingList Where b.ModelPropertyName = ListName AndAlso b.ModelPropertyName <> _ModifierListName AndAlso b.ControlName <> _ModifierControlName Select b
                 If bindsList.Count > 0 Then
                     Dim objProperty = GetProperty(_Model, ListName)
-                    Dim updateValueType As Boolean = False
+                    Dim replaceAllRows As Boolean = False
                     Dim objValue = objProperty.GetValue(_Model)
                     ' Called with no items, the whole table is rebuilt from the model's list
                     ' (initial load, list replaced, or line removed). Called with items, only
                     ' those new items are appended, as for a CollectionChanged Add.
                     If Items Is Nothing Then
                         Items = objValue
-                        updateValueType = True
+                        replaceAllRows = True
                     End If
-                    Dim itm = TryCast(objValue, INotifyCollectionChanged)
+                    Dim observableList = TryCast(objValue, INotifyCollectionChanged)
                     'update events
-                    If Not itm Is Nothing Then
+                    If Not observableList Is Nothing Then
                         ' Removing before adding keeps exactly one subscription, however often the
                         ' grid is refilled for the same list.
-                        RemoveHandler itm.CollectionChanged, AddressOf OnCollectionChanged
-                        AddHandler itm.CollectionChanged, AddressOf OnCollectionChanged
+                        RemoveHandler observableList.CollectionChanged, AddressOf OnCollectionChanged
+                        AddHandler observableList.CollectionChanged, AddressOf OnCollectionChanged
                     End If
 
                     Dim itemType = objValue.GetType.GenericTypeArguments(0)
                     Using dta As New Adapters.DataTableAdapter(_View.SBOForm, ListName, itemType)
 
-                        If updateValueType Then
+                        If replaceAllRows Then
                             dta.Fill(Items, AddressOf OnPropertyChangedInCollection)
                         Else
                             dta.AddItems(Items, AddressOf OnPropertyChangedInCollection)
@@ -555,7 +555,7 @@ Namespace MVVM.ViewModels
             End If
         End Sub
 #Region "Implementação da Interface IBindList para setar valores nas listas do Model"
-        Private Sub _SBO_Application_MenuEvent(ByRef pVal As SAPbouiCOM.MenuEvent, ByRef BubbleEvent As Boolean) Handles _SBOApplication.MenuEvent
+        Private Sub _SBOApplication_MenuEvent(ByRef pVal As SAPbouiCOM.MenuEvent, ByRef BubbleEvent As Boolean) Handles _SBOApplication.MenuEvent
             Try
                 If _Disposed Then Return
                 ' Menu 1281 leads to the search hooks and find mode, and 1282 to the add hooks and
@@ -615,11 +615,11 @@ Namespace MVVM.ViewModels
             End Try
         End Sub
 
-        Private Function GetMenuUID(GridUID As String, Ex As String)
+        Private Function GetMenuUID(GridUID As String, Mode As String)
             ' The ID holds the form UID, the grid UID and the mode ("A" add, "D" remove), so menu
             ' entries from different forms and grids do not clash. The menu handler parses it back
             ' by position.
-            Return String.Format("{0}$${1}$${2}", _View.UniqueID, GridUID, Ex)
+            Return String.Format("{0}$${1}$${2}", _View.UniqueID, GridUID, Mode)
         End Function
 
         Private Sub AddRightClickAddNewLine(MenuUID As String)
@@ -670,8 +670,7 @@ Namespace MVVM.ViewModels
             Dim Grid = TryCast(_View.Items.Item(GridUID).Specific, SAPbouiCOM.Grid)
             ' Rows are read in selection order.
             For i As Integer = 0 To Grid.Rows.SelectedRows.Count - 1
-                Dim IdxRow As Integer = Grid.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_SelectionOrder)
-                Selected.Add(IdxRow)
+                Selected.Add(Grid.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_SelectionOrder))
             Next
             ' The exception is shown in the status bar by the menu handler.
             If Selected.Count = 0 Then Throw New Exception("Nenhuma linha selecionada para exclusão.")
@@ -704,7 +703,7 @@ Namespace MVVM.ViewModels
             Try
                 ' Menu events are application-wide, so only the active form matching this view
                 ' reacts.
-                If CType(_SBOApplication.Forms.ActiveForm, SAPbouiCOM.Form).UniqueID = _View.UniqueID Then
+                If _SBOApplication.Forms.ActiveForm.UniqueID = _View.UniqueID Then
                     RaiseEvent OnSetupSearch()
                 End If
             Catch ex As Exception
@@ -714,7 +713,7 @@ Namespace MVVM.ViewModels
 
         Private Sub RaiseSetupSearchAfterAction()
             Try
-                If CType(_SBOApplication.Forms.ActiveForm, SAPbouiCOM.Form).UniqueID = _View.UniqueID Then
+                If _SBOApplication.Forms.ActiveForm.UniqueID = _View.UniqueID Then
                     SetViewState(SAPbouiCOM.BoFormMode.fm_FIND_MODE)
                 End If
             Catch ex As Exception
@@ -726,7 +725,7 @@ Namespace MVVM.ViewModels
 
         Private Sub RaiseSetupAddBeforeAction()
             Try
-                If CType(_SBOApplication.Forms.ActiveForm, SAPbouiCOM.Form).UniqueID = _View.UniqueID Then
+                If _SBOApplication.Forms.ActiveForm.UniqueID = _View.UniqueID Then
                     RaiseEvent OnSetupAdd()
                 End If
             Catch ex As Exception
@@ -736,7 +735,7 @@ Namespace MVVM.ViewModels
 
         Private Sub RaiseSetupAddAfterAction()
             Try
-                If CType(_SBOApplication.Forms.ActiveForm, SAPbouiCOM.Form).UniqueID = _View.UniqueID Then
+                If _SBOApplication.Forms.ActiveForm.UniqueID = _View.UniqueID Then
                     SetViewState(SAPbouiCOM.BoFormMode.fm_OK_MODE)
                 End If
             Catch ex As Exception

@@ -38,11 +38,11 @@ Namespace MVVM.Views
         Private Sub SetupHandlers()
             AddHandler btnSel.et_CLICK, AddressOf ButtonSelectItem
             AddHandler btnCancel.et_CLICK, AddressOf FormClose
-            AddHandler grid.et_DOUBLE_CLICK, AddressOf SBOItemEvent
+            AddHandler grid.et_DOUBLE_CLICK, AddressOf GridDoubleClick
             AddHandler et_FORM_UNLOAD, AddressOf Unload
         End Sub
 
-        Private Sub SBOItemEvent(FormUID As String, ByRef pval As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
+        Private Sub GridDoubleClick(FormUID As String, ByRef pval As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
             ' Reacts only to completed double-clicks on this form's grid.
             If FormUID = SBOForm.UniqueID AndAlso pval.ActionSuccess AndAlso pval.EventType = SAPbouiCOM.BoEventTypes.et_DOUBLE_CLICK AndAlso pval.ItemUID = grid.Name Then
                 SelectItem(FormUID, pval, BubbleEvent)
@@ -69,9 +69,9 @@ Namespace MVVM.Views
         ''' callers show that as a message box.
         ''' </summary>
         Private Function GetSelectedRow() As Integer
-            Dim selRows = grid?.SBOGrid?.Rows?.SelectedRows?.Count
+            Dim selectedCount = grid?.SBOGrid?.Rows?.SelectedRows?.Count
 
-            If selRows Is Nothing OrElse selRows = 0 Then
+            If selectedCount Is Nothing OrElse selectedCount = 0 Then
                 Throw New Exception("Nenhuma linha foi selecionada.")
             End If
             Return grid.SBOGrid.Rows.SelectedRows.Item(0, SAPbouiCOM.BoOrderType.ot_RowOrder)

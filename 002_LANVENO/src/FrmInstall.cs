@@ -83,13 +83,13 @@ namespace LANVENO
 			get { return _cmdInstall; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				System.EventHandler EventHandler = cmdInstall_Click;
+				System.EventHandler handler = cmdInstall_Click;
 				if (_cmdInstall != null) {
-					_cmdInstall.Click -= EventHandler;
+					_cmdInstall.Click -= handler;
 				}
 				_cmdInstall = value;
 				if (_cmdInstall != null) {
-					_cmdInstall.Click += EventHandler;
+					_cmdInstall.Click += handler;
 				}
 			}
 		}
@@ -100,13 +100,13 @@ namespace LANVENO
 			get { return _cmdCancel; }
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set {
-				System.EventHandler EventHandler = cmdCancel_Click;
+				System.EventHandler handler = cmdCancel_Click;
 				if (_cmdCancel != null) {
-					_cmdCancel.Click -= EventHandler;
+					_cmdCancel.Click -= handler;
 				}
 				_cmdCancel = value;
 				if (_cmdCancel != null) {
-					_cmdCancel.Click += EventHandler;
+					_cmdCancel.Click += handler;
 				}
 			}
 		}
@@ -212,13 +212,13 @@ namespace LANVENO
 		#region [Inicialização - WinApi]
 
 		[DllImport("AddOnInstallAPI.dll", EntryPoint = "EndInstallEx", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-		public static extern int EndInstallEx([MarshalAs(UnmanagedType.VBByRefStr)] ref string str, bool b);
+		public static extern int EndInstallEx([MarshalAs(UnmanagedType.VBByRefStr)] ref string errInfo, bool success);
 
 		[DllImport("AddOnInstallAPI.dll", EntryPoint = "EndUninstall", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-		public static extern int EndUninstall([MarshalAs(UnmanagedType.VBByRefStr)] ref string str, bool b); 
+		public static extern int EndUninstall([MarshalAs(UnmanagedType.VBByRefStr)] ref string errInfo, bool success); 
 
 		[DllImport("AddOnInstallAPI.dll", EntryPoint = "SetAddOnFolder", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
-		public static extern int SetAddOnFolder([MarshalAs(UnmanagedType.VBByRefStr)] ref string srrPath);
+		public static extern int SetAddOnFolder([MarshalAs(UnmanagedType.VBByRefStr)] ref string path);
 
 		[DllImport("AddOnInstallAPI.dll", EntryPoint = "RestartNeeded", ExactSpelling = true, CharSet = CharSet.Ansi, SetLastError = true)]
 		public static extern Int32 RestartNeeded();
@@ -257,21 +257,20 @@ namespace LANVENO
 
 				//Verifica se foi repassado algum parametro já para a realização da instalação
 				if (System.Environment.GetCommandLineArgs().Length == 2) {
-					string _param = (System.Environment.GetCommandLineArgs().GetValue(1)).ToString();
+					string arg = System.Environment.GetCommandLineArgs()[1];
 
 					//Se foi selecionado para a desinstalação
-					if (_param.ToUpper() == "/U") {
+					if (arg.ToUpper() == "/U") {
 						UnInstall();
 						return;
 					}
 
 					//Quebra o parametro para pegar o caminho do SBO e caminho onde instalar o addon
-					string[] parameters = new string[3];
-					parameters = _param.Split('|');
-					_PathDestino = parameters.GetValue(0).ToString();
+					string[] parameters = arg.Split('|');
+					_PathDestino = parameters[0];
 					txtDest.Text = _PathDestino;
 
-					_PathDllAddOnInstallAPI = parameters.GetValue(1).ToString();
+					_PathDllAddOnInstallAPI = parameters[1];
 					_PathDllAddOnInstallAPI = _PathDllAddOnInstallAPI.Remove(_PathDllAddOnInstallAPI.Length - 19, 19);
 
 				} else {
@@ -291,12 +290,12 @@ namespace LANVENO
 		public string GetPath()
 		{
 			string ErrInfo = "";
-			string srrPath = GetRegValue(RegistryHive.LocalMachine, "SOFTWARE", _AddonName, ref ErrInfo);
-			if (string.IsNullOrEmpty(srrPath)) {
+			string path = GetRegValue(RegistryHive.LocalMachine, "SOFTWARE", _AddonName, ref ErrInfo);
+			if (string.IsNullOrEmpty(path)) {
 				MsgBox("Erro encontrado: " + ErrInfo, MsgBoxStyle.Critical, "Erro");
 			}
 
-			return srrPath;
+			return path;
 		}
 
 		/// <summary>
@@ -335,9 +334,9 @@ namespace LANVENO
 					break;
 			}
 			try {
-				using (RegistryKey newKey = key.OpenSubKey(Key)) {
-					if (newKey != null) {
-						returnValue = Convert.ToString(newKey.GetValue(ValueName));
+				using (RegistryKey subKey = key.OpenSubKey(Key)) {
+					if (subKey != null) {
+						returnValue = Convert.ToString(subKey.GetValue(ValueName));
 					}
 				}
 			} catch (Exception ex) {
@@ -419,12 +418,12 @@ namespace LANVENO
 			string pathtempName = path + @"\" + tempName;
 
 			//Os arquivos são copiados inicialmente com outro nome e depois renomeados ao final do processo
-			using (var myAssembly = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(_NamespaceAddon + "." + oldName)) {
+			using (var resourceStream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(_NamespaceAddon + "." + oldName)) {
 				if (System.IO.File.Exists(pathtempName))
 					System.IO.File.Delete(pathtempName);
 				using (var tempStream = System.IO.File.Create(pathtempName)) {
 
-					if ((myAssembly == null)) {
+					if ((resourceStream == null)) {
 						MsgBox("The project is missing '" + oldName + "' as an embeded resource, please read the ReadMe.html, " + "in this sample folder, for further info...", MsgBoxStyle.Critical, "Erro");
 						GC.Collect();
 						System.Windows.Forms.Application.Exit();
@@ -432,9 +431,9 @@ namespace LANVENO
 						Environment.Exit(0);
 					}
 
-					byte[] tempReader = new byte[(int)myAssembly.Length + 1];
-					myAssembly.Read(tempReader, 0, (int)myAssembly.Length);
-					tempStream.Write(tempReader, 0, (int)myAssembly.Length);
+					byte[] buffer = new byte[(int)resourceStream.Length + 1];
+					resourceStream.Read(buffer, 0, (int)resourceStream.Length);
+					tempStream.Write(buffer, 0, (int)resourceStream.Length);
 					tempStream.Close();
 				}
 				if (File.Exists(pathnewName))
@@ -482,7 +481,7 @@ namespace LANVENO
 				//Pergunta o diretório onde o caminho do addon no SBO
 				Environment.CurrentDirectory = _PathDllAddOnInstallAPI;
 				string StrPath = txtDest.Text;
-				int ret = SetAddOnFolder(ref StrPath);
+				SetAddOnFolder(ref StrPath);
 				this.txtDest.Text = StrPath;
 				_PathDestino = txtDest.Text;
 				if (!(Directory.Exists(_PathDestino)))

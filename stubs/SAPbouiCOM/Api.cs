@@ -1,5 +1,5 @@
 // Stand-in for the client's UI API (SAPbouiCOM): the interfaces, written from the library's calls.
-// The I-interfaces declare exactly what the classes in 001_B1Forms/src/Interfaces implement; the
+// The I-interfaces declare exactly what the classes in B1Forms/src/Interfaces implement; the
 // types the library names in its variables inherit them. Client.cs, Items.cs and Data.cs hold the
 // in-memory client behind them.
 using System.Collections;

@@ -102,9 +102,9 @@ Namespace Adapters
 
             Me.SetWithEvents()
 
-            Dim vItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
 
-            If vItem Is Nothing Then
+            If existingItem Is Nothing Then
 
                 ' The item UID is the control Name. The event handler matches pVal.ItemUID against
                 ' Me.Name, so the two must stay equal.
@@ -120,7 +120,7 @@ Namespace Adapters
             Else
                 ' An item that already exists on the form is reused as it is. No designer
                 ' properties are reapplied and no data source is created or bound.
-                _Item = DirectCast(vItem, SAPbouiCOM.IItem)
+                _Item = DirectCast(existingItem, SAPbouiCOM.IItem)
                 _ComboBox = _Item.Specific
                 Me._DesignerItem = _Item
                 Me._DesignerComboBox = _ComboBox
@@ -140,9 +140,9 @@ Namespace Adapters
 
             Me.SetWithEvents()
 
-            Dim vItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+            Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
 
-            If vItem Is Nothing Then
+            If existingItem Is Nothing Then
                 ' The panel offset is added to the designer values before they are copied, so the
                 ' designer Top and Left are relative to the panel. For example, a designer Top of
                 ' 20 with InitTop 100 gives a form item Top of 120. The offset applies only when
@@ -163,7 +163,7 @@ Namespace Adapters
                 Me._DesignerItem = _Item
                 Me._DesignerComboBox = _ComboBox
             Else
-                _Item = DirectCast(vItem, SAPbouiCOM.IItem)
+                _Item = DirectCast(existingItem, SAPbouiCOM.IItem)
                 _ComboBox = _Item.Specific
                 Me._DesignerItem = _Item
                 Me._DesignerComboBox = _ComboBox

@@ -70,10 +70,10 @@ Public Class EditTextAdapter
         Me.SetWithEvents()
         ' If the form already has an item with this Name, it is reused as is. No designer values
         ' are copied onto it, and it is not resized.
-        Dim SAPControl As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+        Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
 
-        If Not SAPControl Is Nothing Then
-            Me._Item = DirectCast(SAPControl, SAPbouiCOM.IItem)
+        If Not existingItem Is Nothing Then
+            Me._Item = DirectCast(existingItem, SAPbouiCOM.IItem)
             Me._EditText = DirectCast(Me._Item.Specific, SAPbouiCOM.IEditText)
             Me._DesignerItem = Me._Item
             Me._DesignerEditText = Me._EditText
@@ -111,11 +111,11 @@ Public Class EditTextAdapter
         Me._SBOApplication = ApplicationAdapter.GetApplication
         Me._Form = SBOForm
         Me.SetWithEvents()
-        Dim SAPControl As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
+        Dim existingItem As Object = ApplicationAdapter.GetItem(SBOForm, Me.Name)
 
 
-        If Not SAPControl Is Nothing Then
-            Me._Item = DirectCast(SAPControl, SAPbouiCOM.IItem)
+        If Not existingItem Is Nothing Then
+            Me._Item = DirectCast(existingItem, SAPbouiCOM.IItem)
             Me._EditText = DirectCast(Me._Item.Specific, SAPbouiCOM.IEditText)
             Me._DesignerItem = Me._Item
             Me._DesignerEditText = Me._EditText
